@@ -1,0 +1,312 @@
+Option Strict On
+Imports System.IO
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Undoes the newest recorded step for the selected mode. Keys are current paths and values are
+    ''' the paths to move back to. Items that fail stay in the step so a later undo can retry them.
+    ''' </summary>
+    Private Sub ExecuteRename(sender As System.Object, e As System.EventArgs) Handles ButtonRenUndo.Click
+        ' Application.DoEvents in the loop lets further clicks be processed, so this flag makes a
+        ' second click return at once instead of starting a nested undo.
+        If IsRunning = True Then
+            Exit Sub
+        End If
+        IsRunning = True
+
+        ' The mode radio buttons are read again for every item, so they are disabled for the whole
+        ' loop; switching mode mid-run would move items with the wrong map.
+        RadioButtonWorkFileName.Enabled = False
+        RadioButtonWorkFileMov.Enabled = False
+        RadioButtonWorkFolderName.Enabled = False
+        RadioButtonWorkFolderMov.Enabled = False
+        RadioButtonDiffFileMov.Enabled = False
+
+        TextBoxRenInFolder.Enabled = False
+        TextBoxRenBef.Enabled = False
+        TextBoxRenAft.Enabled = False
+
+        ComboRenZero.Enabled = False
+        ComboRenSort.Enabled = False
+        ComboRenAscending.Enabled = False
+
+        ButtonRenDragDrop.Enabled = False
+        ButtonRenInFolder.Enabled = False
+        ButtonRen.Enabled = False
+        ButtonRenUndo.Enabled = False
+
+        Dim iLngCtrCnt As Integer = 0
+        Dim iLngCtrErr As Integer = 0
+        Dim wrkErrTarget As String = String.Empty
+
+        ' Starts with one empty entry so that, when neither rename mode is checked, the loop runs
+        ' once, skips it and only "UNDO:Unknown" is logged.
+        Dim widthLK_Target() As String = {String.Empty}
+        ' Named yyyyMMdd plus ".log", so there is one file per day and every undo on that day
+        ' appends to it.
+        Dim widthLK_LogFile As String = String.Concat(Date.Now.ToString("yyyyMMdd"), ".log")
+        Dim widthLK_LogData As String = String.Concat("DTM:", Date.Now.ToString("yyyy/MM/dd HH:mm"), Environment.NewLine)
+
+        If RadioButtonWorkFileName.Checked = True Then
+            ' The keys are copied to an array first because the loop removes entries from the same
+            ' collection.
+            widthLK_Target = History.OriginalNames(History.OriginalNames.Length - 1).Keys.ToArray
+            widthLK_LogData &= String.Concat("UNDO:FILE_RENAME", Environment.NewLine)
+        ElseIf RadioButtonWorkFolderName.Checked = True Then
+            widthLK_Target = History.RenamedNames(History.RenamedNames.Length - 1).Keys.ToArray
+            widthLK_LogData &= String.Concat("UNDO:FOLDER_RENAME", Environment.NewLine)
+        Else
+            widthLK_LogData &= String.Concat("UNDO:Unknown", Environment.NewLine)
+        End If
+
+        For Each widthLK_Val01 As String In widthLK_Target
+            Try
+                If String.IsNullOrEmpty(widthLK_Val01) = True Then
+                    Continue For
+                End If
+                ' Keeps the window responsive during long batches; this is why the controls above
+                ' are locked.
+                Application.DoEvents()
+                If RadioButtonWorkFileName.Checked = True Then
+                    ' The entry is removed only after the move succeeds, so a failed item remains
+                    ' and keeps the step from being dropped below.
+                    File.Move(widthLK_Val01, History.OriginalNames(History.OriginalNames.Length - 1)(widthLK_Val01))
+                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.OriginalNames(History.OriginalNames.Length - 1)(widthLK_Val01), """", Environment.NewLine)
+                    History.OriginalNames(History.OriginalNames.Length - 1).Remove(widthLK_Val01)
+
+                ElseIf RadioButtonWorkFolderName.Checked = True Then
+                    Directory.Move(widthLK_Val01, History.RenamedNames(History.RenamedNames.Length - 1)(widthLK_Val01))
+                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.RenamedNames(History.RenamedNames.Length - 1)(widthLK_Val01), """", Environment.NewLine)
+                    History.RenamedNames(History.RenamedNames.Length - 1).Remove(widthLK_Val01)
+                End If
+
+                ' Counts successes only; a thrown move skips this line.
+                iLngCtrCnt += 1
+            Catch ex As Exception
+                iLngCtrErr += 1
+                ' Only the last failing path is kept for the message; the log has every failure.
+                wrkErrTarget = widthLK_Val01
+                If RadioButtonWorkFileName.Checked = True Then
+                    ' Line breaks in the exception text become spaces so each ERR:MSG stays on one
+                    ' log line.
+                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.OriginalNames(History.OriginalNames.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
+
+                ElseIf RadioButtonWorkFolderName.Checked = True Then
+                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.RenamedNames(History.RenamedNames.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
+                End If
+            End Try
+        Next
+
+
+        ' A step is dropped only when all its entries were moved back. With three or more slots
+        ' the array shrinks by one, for example from 3 to 2. With two or fewer, the whole history
+        ' is cleared and undo is disabled.
+        If RadioButtonWorkFileName.Checked = True Then
+            If IsNothing(History.OriginalNames) = False Then
+                If History.OriginalNames(History.OriginalNames.Length - 1).Count < 1 Then
+                    If History.OriginalNames.Length > 2 Then
+                        ReDim Preserve History.OriginalNames(History.OriginalNames.Length - 2)
+                        ButtonRenUndo.Enabled = True
+                    Else
+                        History.OriginalNames = Nothing
+                        ButtonRenUndo.Enabled = False
+                    End If
+                End If
+            End If
+
+        ElseIf RadioButtonWorkFolderName.Checked = True Then
+            If IsNothing(History.RenamedNames) = False Then
+                If History.RenamedNames(History.RenamedNames.Length - 1).Count < 1 Then
+                    If History.RenamedNames.Length > 2 Then
+                        ReDim Preserve History.RenamedNames(History.RenamedNames.Length - 2)
+                        ButtonRenUndo.Enabled = True
+                    Else
+                        History.RenamedNames = Nothing
+                        ButtonRenUndo.Enabled = False
+                    End If
+                End If
+            End If
+        End If
+
+        Call UpdateUndoButtons(0)
+
+        ' Log failures are swallowed so the result message and the control re-enabling below still
+        ' run.
+        Try
+            If Directory.Exists(Resources.LogFolder) = False Then Directory.CreateDirectory(Resources.LogFolder)
+            ' The blank line separates one run from the next in the daily file.
+            widthLK_LogData &= Environment.NewLine
+            ' The folder and file name are joined without a separator, so LogFolder must end with
+            ' one.
+            File.AppendAllText(String.Concat(Resources.LogFolder, widthLK_LogFile), widthLK_LogData)
+        Catch ex As Exception
+        End Try
+
+        ' Any error shows the error count and the last failed path instead of the processed count.
+        If iLngCtrErr > 0 Then
+            Call Messages.ShowMessage(String.Concat("エラーが発生しました。", Environment.NewLine, "エラー件数：", CStr(iLngCtrErr), "件", Environment.NewLine, "エラー最後の対象：", wrkErrTarget), MessageBoxIcon.Error)
+
+        Else
+            Call Messages.ShowMessage(String.Concat("処理件数：", CStr(iLngCtrCnt)), MessageBoxIcon.Information)
+        End If
+
+        ' ButtonRen and ButtonRenUndo are not re-enabled here; undo availability was already set
+        ' from the remaining history.
+        RadioButtonWorkFileName.Enabled = True
+        RadioButtonWorkFileMov.Enabled = True
+        RadioButtonWorkFolderName.Enabled = True
+        RadioButtonWorkFolderMov.Enabled = True
+        RadioButtonDiffFileMov.Enabled = True
+
+        TextBoxRenInFolder.Enabled = True
+        TextBoxRenBef.Enabled = True
+        TextBoxRenAft.Enabled = True
+
+        ComboRenZero.Enabled = True
+        ComboRenSort.Enabled = True
+        ComboRenAscending.Enabled = True
+
+        ButtonRenDragDrop.Enabled = True
+        ButtonRenInFolder.Enabled = True
+
+        TimerLimit.Start()
+
+    End Sub
+
+    ''' <summary>
+    ''' Copy is only the cursor effect that allows the drop. The drop handler reads a path and never
+    ''' copies anything.
+    ''' </summary>
+    Private Sub AcceptDragCopyMovIn(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles ButtonMovInDragDrop.DragEnter
+        Try
+            e.Effect = DragDropEffects.Copy
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub SetMovInFromDrop(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles ButtonMovInDragDrop.DragDrop
+        Try
+            ' "FileNameW" is the shell's Unicode file-name list. Only the first dropped item is
+            ' used, and a dropped file yields its containing folder.
+            If e.Data.GetDataPresent("FileNameW") = True Then
+                Dim widthLK_FileList() As String = CType(e.Data.GetData("FileNameW"), String())
+                If widthLK_FileList.Length > 0 Then
+                    If File.Exists(widthLK_FileList(0)) Then
+                        TextBoxMovInFolder.Text = Path.GetDirectoryName(widthLK_FileList(0))
+                    Else
+                        ' Anything that is not an existing file is taken as given, whether it is a
+                        ' folder or a path that no longer exists.
+                        TextBoxMovInFolder.Text = widthLK_FileList(0)
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub BrowseMovInFolder(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonMovInFolder.Click
+        Dim widthLK_FolderSelect As New FolderBrowserDialog
+        widthLK_FolderSelect.Description = "フォルダーを選択してください。"
+        widthLK_FolderSelect.ShowNewFolderButton = True
+        If widthLK_FolderSelect.ShowDialog(Me) = DialogResult.OK Then
+            TextBoxMovInFolder.Text = widthLK_FolderSelect.SelectedPath
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fires for typing, dropping and browsing alike, since all of them set Text.
+    ''' </summary>
+    Private Sub SaveMovInFolderPath(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxMovInFolder.TextChanged
+        History.SourceFolder = TextBoxMovInFolder.Text
+    End Sub
+
+    Private Sub SelectAllMovInFolder(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBoxMovInFolder.KeyDown
+        ' Ctrl+A selects all the text. SuppressKeyPress stops the key from also reaching the text
+        ' box.
+        If (e.KeyCode = Keys.A And e.Control) = True Then
+            TextBoxMovInFolder.SelectAll()
+            e.SuppressKeyPress = True
+        End If
+    End Sub
+
+    Private Sub SelectAllMovOutFolder(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBoxMovOutFolder.KeyDown
+        If (e.KeyCode = Keys.A And e.Control) = True Then
+            TextBoxMovOutFolder.SelectAll()
+            e.SuppressKeyPress = True
+        End If
+    End Sub
+
+    Private Sub SelectAllMov(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBoxMov.KeyDown
+        If (e.KeyCode = Keys.A And e.Control) = True Then
+            TextBoxMov.SelectAll()
+            e.SuppressKeyPress = True
+        End If
+    End Sub
+
+    Private Sub AcceptDragCopyMovOut(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles ButtonMovOutDragDrop.DragEnter
+        Try
+            e.Effect = DragDropEffects.Copy
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub SetMovOutFromDrop(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles ButtonMovOutDragDrop.DragDrop
+        Try
+            If e.Data.GetDataPresent("FileNameW") = True Then
+                Dim widthLK_FileList() As String = CType(e.Data.GetData("FileNameW"), String())
+                If widthLK_FileList.Length > 0 Then
+                    If File.Exists(widthLK_FileList(0)) Then
+                        TextBoxMovOutFolder.Text = Path.GetDirectoryName(widthLK_FileList(0))
+                    Else
+                        TextBoxMovOutFolder.Text = widthLK_FileList(0)
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub BrowseMovOutFolder(sender As System.Object, e As System.EventArgs) Handles ButtonMovOutFolder.Click
+        Dim widthLK_FolderSelect As New FolderBrowserDialog
+        Try
+            widthLK_FolderSelect.Description = "フォルダーを選択してください。"
+            widthLK_FolderSelect.ShowNewFolderButton = True
+            If widthLK_FolderSelect.ShowDialog(Me) = DialogResult.OK Then
+                TextBoxMovOutFolder.Text = widthLK_FolderSelect.SelectedPath
+            End If
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub SaveZeroOption(sender As System.Object, e As System.EventArgs) Handles ComboRenZero.SelectedIndexChanged
+        Try
+            ' If the lookup or conversion throws, for example with no selection, the previous
+            ' digit width is kept.
+            Options.DigitWidth = CInt(GetZeroLabel(ComboRenZero.SelectedIndex))
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub SaveSortOption(sender As System.Object, e As System.EventArgs) Handles ComboRenSort.SelectedIndexChanged
+        Try
+            ' A failed lookup leaves the previous sort key unchanged.
+            Options.SortKey = GetSortName(ComboRenSort.SelectedIndex)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub SaveAscendingOption(sender As System.Object, e As System.EventArgs) Handles ComboRenAscending.SelectedIndexChanged
+        Try
+            ' A failed lookup leaves the previous sort order unchanged.
+            Options.SortOrder = GetAscendingName(ComboRenAscending.SelectedIndex)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub SaveMovOutFolderPath(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxMovOutFolder.TextChanged
+        History.TargetFolder = TextBoxMovOutFolder.Text
+    End Sub
+End Class
