@@ -43,11 +43,11 @@ Partial Public Class MainForm
             Dim logfil_nam As String = System.DateTime.Now.ToString("yyyyMMdd") & ".log"
             Dim logfil_txt As String = "DTM:" & System.DateTime.Now.ToString("yyyy/MM/dd HH:mm") & Environment.NewLine
 
-            ' Only the diff-move mode reads History.Moves. Its last element is the most recent
+            ' Only the diff-move mode reads History.Mappings. Its last element is the most recent
             ' move set, keyed by the file's current path.
             If RadioButtonDiffFileMov.Checked = True Then
                 '前回保存した内容からのundoの場合
-                targets = History.Moves(History.Moves.Length - 1).Keys.ToArray
+                targets = History.Mappings(History.Mappings.Length - 1).Keys.ToArray
 
                 logfil_txt &= "UNDO:FILE_DIFF_MOVE" & Environment.NewLine
             Else
@@ -70,9 +70,9 @@ Partial Public Class MainForm
                     ' Each key is moved back to its stored value. Logging must come before Remove
                     ' because it reads that value. A failed move keeps its entry, so a later undo
                     ' can retry it.
-                    System.IO.File.Move(src, History.Moves(History.Moves.Length - 1)(src))
-                    logfil_txt &= """" & src & """" & Space(1) & """" & History.Moves(History.Moves.Length - 1)(src) & """" & Environment.NewLine
-                    History.Moves(History.Moves.Length - 1).Remove(src)
+                    System.IO.File.Move(src, History.Mappings(History.Mappings.Length - 1)(src))
+                    logfil_txt &= """" & src & """" & Space(1) & """" & History.Mappings(History.Mappings.Length - 1)(src) & """" & Environment.NewLine
+                    History.Mappings(History.Mappings.Length - 1).Remove(src)
 
                     cur_ok += 1
 
@@ -82,7 +82,7 @@ Partial Public Class MainForm
                     ' The entry is still present here, because Remove is only reached after a
                     ' successful move.
                     logfil_txt &= "ERR:IN:" & src & Environment.NewLine &
-                                    "ERR:OUT:" & History.Moves(History.Moves.Length - 1)(src) & Environment.NewLine &
+                                    "ERR:OUT:" & History.Mappings(History.Mappings.Length - 1)(src) & Environment.NewLine &
                                     "ERR:MSG:" & Replace(ex.Message, Environment.NewLine, Space(1)) & Environment.NewLine
 
                 End Try
@@ -91,13 +91,13 @@ Partial Public Class MainForm
             ' The last move set is dropped only once every entry has been undone. With three sets,
             ' ReDim to upper bound 1 keeps two of them. With two or fewer, the whole history is
             ' cleared and undo is disabled.
-            If Not IsNothing(History.Moves) AndAlso History.Moves(History.Moves.Length - 1).Count < 1 Then
+            If Not IsNothing(History.Mappings) AndAlso History.Mappings(History.Mappings.Length - 1).Count < 1 Then
                 '0件になった場合はundoを無効にする
-                If History.Moves.Length > 2 Then
-                    ReDim Preserve History.Moves(History.Moves.Length - 2)
+                If History.Mappings.Length > 2 Then
+                    ReDim Preserve History.Mappings(History.Mappings.Length - 2)
                     ButtonDiffMovUndo.Enabled = True
                 Else
-                    History.Moves = Nothing
+                    History.Mappings = Nothing
                     ButtonDiffMovUndo.Enabled = False
                 End If
             End If
@@ -358,9 +358,9 @@ Partial Public Class MainForm
         Dim ret As Boolean = False    '実行結果
 
         Try
-            Messages.Ini.WriteValue("RENAME_SETTING", "REN_ZERO", CStr(Options.DigitWidth))
-            Messages.Ini.WriteValue("RENAME_SETTING", "REN_SORT", Options.SortKey)
-            Messages.Ini.WriteValue("RENAME_SETTING", "REN_ASC", Options.SortOrder)
+            Messages.IniFile.WriteValue("RENAME_SETTING", "REN_ZERO", CStr(Options.DigitWidth))
+            Messages.IniFile.WriteValue("RENAME_SETTING", "REN_SORT", Options.SortKey)
+            Messages.IniFile.WriteValue("RENAME_SETTING", "REN_ASC", Options.SortOrder)
 
             ret = True
 
