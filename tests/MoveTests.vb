@@ -1,0 +1,110 @@
+Public Class MoveTests
+
+    Private Shared Sub Move(session As FormSession, source As String, target As String, nameText As String)
+        session.Form.TextBoxMovInFolder.Text = source
+        session.Form.TextBoxMovOutFolder.Text = target
+        session.Form.TextBoxMov.Text = nameText
+        session.Click(session.Form.ButtonMov)
+    End Sub
+
+    Private Shared Sub DiffMove(session As FormSession, reference As String, target As String, destination As String)
+        session.Form.RadioButtonDiffFileMov.Checked = True
+        session.Form.TextBoxDiffMovInFolder.Text = reference
+        session.Form.TextBoxDiffMovTarFolder.Text = target
+        session.Form.TextBoxDiffMovMovFolder.Text = destination
+        session.Click(session.Form.ButtonDiffMov)
+    End Sub
+
+    <Fact>
+    Public Sub MovesTheFilesWhoseNameHoldsTheTextAndUndoesIt()
+        Using session As New FormSession
+            Dim source As String = session.MakeFolder("source", "keep.txt", "move1.txt", "move2.txt")
+            Directory.CreateDirectory(Path.Combine(source, "movedir"))
+            Dim target As String = session.MakeFolder("target")
+            session.Form.RadioButtonWorkFileMov.Checked = True
+            Move(session, source, target, "move")
+
+            Assert.Equal({"keep.txt", "movedir"}, session.Names(source))
+            Assert.Equal({"move1.txt", "move2.txt"}, session.Names(target))
+            Assert.Contains("JOB:FILE_MOVE", session.LogText())
+
+            session.Click(session.Form.ButtonMovUndo)
+            Assert.Equal({"keep.txt", "move1.txt", "move2.txt", "movedir"}, session.Names(source))
+            Assert.Empty(session.Names(target))
+            Assert.Contains("UNDO:FILE_MOVE", session.LogText())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MovesTheFoldersWhoseNameHoldsTheTextAndUndoesIt()
+        Using session As New FormSession
+            Dim source As String = session.MakeFolder("source", "da.txt")
+            Directory.CreateDirectory(Path.Combine(source, "da"))
+            Directory.CreateDirectory(Path.Combine(source, "db"))
+            Dim target As String = session.MakeFolder("target")
+            session.Form.RadioButtonWorkFolderMov.Checked = True
+            Move(session, source, target, "d")
+
+            Assert.Equal({"da.txt"}, session.Names(source))
+            Assert.Equal({"da", "db"}, session.Names(target))
+
+            session.Click(session.Form.ButtonMovUndo)
+            Assert.Equal({"da", "da.txt", "db"}, session.Names(source))
+            Assert.Contains("UNDO:FOLDER_MOVE", session.LogText())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AMissingDestinationIsMadeOnlyAfterYes()
+        Using session As New FormSession
+            Dim source As String = session.MakeFolder("source", "a.txt")
+            Dim target As String = Path.Combine(session.Folder, "new")
+            session.Form.RadioButtonWorkFileMov.Checked = True
+            session.Answer = DialogResult.No
+            Move(session, source, target, "")
+            Assert.False(Directory.Exists(target))
+            Assert.Equal({"a.txt"}, session.Names(source))
+
+            session.Answer = DialogResult.Yes
+            Move(session, source, target, "")
+            Assert.Equal({"a.txt"}, session.Names(target))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MovesTheFilesThatTheReferenceFolderLacksAndUndoesIt()
+        Using session As New FormSession
+            Dim reference As String = session.MakeFolder("reference", "a.txt")
+            Dim target As String = session.MakeFolder("target", "a.txt", "b.txt", "c.txt")
+            Dim destination As String = session.MakeFolder("destination")
+            DiffMove(session, reference, target, destination)
+
+            Assert.Equal({"a.txt"}, session.Names(target))
+            Assert.Equal({"b.txt", "c.txt"}, session.Names(destination))
+            Assert.Contains("JOB:FILE_DIFF_MOVE", session.LogText())
+
+            session.Click(session.Form.ButtonDiffMovUndo)
+            Assert.Equal({"a.txt", "b.txt", "c.txt"}, session.Names(target))
+            Assert.Empty(session.Names(destination))
+            Assert.Contains("UNDO:FILE_DIFF_MOVE", session.LogText())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyFolderFieldStopsEachRunWithMessage201()
+        Using session As New FormSession
+            Dim folder As String = session.MakeFolder("work", "a.txt")
+            session.Form.TextBoxRenBef.Text = "a"
+            session.Click(session.Form.ButtonRen)
+            Assert.Equal({session.Form.Resources.GetMessage(201)}, session.Shown)
+
+            session.Form.RadioButtonWorkFileMov.Checked = True
+            Move(session, folder, "", "a")
+            Assert.Equal({session.Form.Resources.GetMessage(201)}, session.Shown)
+
+            DiffMove(session, folder, folder, "")
+            Assert.Equal({session.Form.Resources.GetMessage(201)}, session.Shown)
+            Assert.Equal({"a.txt"}, session.Names(folder))
+        End Using
+    End Sub
+End Class
