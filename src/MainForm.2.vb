@@ -49,6 +49,9 @@ Partial Public Class MainForm
             TextBoxRenInFolder.Enabled = True
             TextBoxRenBef.Enabled = True
             TextBoxRenAft.Enabled = True
+            ComboRenZero.Enabled = True
+            ComboRenSort.Enabled = True
+            ComboRenAscending.Enabled = True
             IsRunning = False
             Return
         ElseIf String.IsNullOrEmpty(TextBoxRenBef.Text) Then

@@ -228,6 +228,11 @@ Partial Public Class MainForm
             If History.ReplaceText = String.Empty Or History.SearchText = String.Empty Or History.MacroText = String.Empty Then
                 Messages.ShowMessage(Resources.GetMessage(201), MessageBoxIcon.Error)
 
+                RadioButtonWorkFileName.Enabled = True
+                RadioButtonWorkFileMov.Enabled = True
+                RadioButtonWorkFolderName.Enabled = True
+                RadioButtonWorkFolderMov.Enabled = True
+                RadioButtonDiffFileMov.Enabled = True
                 ButtonDiffMovInFolderDragDrop.Enabled = True
                 TextBoxDiffMovInFolder.Enabled = True
                 ButtonDiffMovInFolder.Enabled = True
@@ -237,7 +242,7 @@ Partial Public Class MainForm
                 ButtonDiffMovMovDragDrop.Enabled = True
                 TextBoxDiffMovMovFolder.Enabled = True
                 ButtonDiffMovMovFolder.Enabled = True
-                ButtonDiffMovUndo.Enabled = True
+                UpdateUndoButtons(2)
                 ButtonDiffMov.Enabled = True
                 IsRunning = False
                 Exit Sub
@@ -261,6 +266,11 @@ Partial Public Class MainForm
                     Catch ex As Exception
                         Messages.ShowMessage(Resources.GetMessage(304) & System.Environment.NewLine & ex.Message, MessageBoxIcon.Error)
 
+                        RadioButtonWorkFileName.Enabled = True
+                        RadioButtonWorkFileMov.Enabled = True
+                        RadioButtonWorkFolderName.Enabled = True
+                        RadioButtonWorkFolderMov.Enabled = True
+                        RadioButtonDiffFileMov.Enabled = True
                         ButtonDiffMovInFolderDragDrop.Enabled = True
                         TextBoxDiffMovInFolder.Enabled = True
                         ButtonDiffMovInFolder.Enabled = True
@@ -270,12 +280,17 @@ Partial Public Class MainForm
                         ButtonDiffMovMovDragDrop.Enabled = True
                         TextBoxDiffMovMovFolder.Enabled = True
                         ButtonDiffMovMovFolder.Enabled = True
-                        ButtonDiffMovUndo.Enabled = True
+                        UpdateUndoButtons(2)
                         ButtonDiffMov.Enabled = True
                         IsRunning = False
                         Exit Sub
                     End Try
                 Else
+                    RadioButtonWorkFileName.Enabled = True
+                    RadioButtonWorkFileMov.Enabled = True
+                    RadioButtonWorkFolderName.Enabled = True
+                    RadioButtonWorkFolderMov.Enabled = True
+                    RadioButtonDiffFileMov.Enabled = True
                     ButtonDiffMovInFolderDragDrop.Enabled = True
                     TextBoxDiffMovInFolder.Enabled = True
                     ButtonDiffMovInFolder.Enabled = True
@@ -285,7 +300,7 @@ Partial Public Class MainForm
                     ButtonDiffMovMovDragDrop.Enabled = True
                     TextBoxDiffMovMovFolder.Enabled = True
                     ButtonDiffMovMovFolder.Enabled = True
-                    ButtonDiffMovUndo.Enabled = True
+                    UpdateUndoButtons(2)
                     ButtonDiffMov.Enabled = True
                     IsRunning = False
                     Exit Sub

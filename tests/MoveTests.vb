@@ -90,6 +90,12 @@ Public Class MoveTests
         End Using
     End Sub
 
+    ''' <summary>A stopped run leaves every mode free to choose and no undo without a history.</summary>
+    Private Shared Sub AssertModesFree(form As FileRenamer.MainForm, undoButton As Button)
+        Assert.True(form.RadioButtonWorkFileName.Enabled AndAlso form.RadioButtonWorkFileMov.Enabled AndAlso form.RadioButtonWorkFolderName.Enabled AndAlso form.RadioButtonWorkFolderMov.Enabled AndAlso form.RadioButtonDiffFileMov.Enabled)
+        Assert.False(undoButton.Enabled)
+    End Sub
+
     <Fact>
     Public Sub AnEmptyFolderFieldStopsEachRunWithMessage201()
         Using session As New FormSession
@@ -97,14 +103,69 @@ Public Class MoveTests
             session.Form.TextBoxRenBef.Text = "a"
             session.Click(session.Form.ButtonRen)
             Assert.Equal({session.Form.Resources.GetMessage(201)}, session.Shown)
+            AssertModesFree(session.Form, session.Form.ButtonRenUndo)
+            Assert.True(session.Form.ComboRenZero.Enabled AndAlso session.Form.ComboRenSort.Enabled AndAlso session.Form.ComboRenAscending.Enabled)
 
             session.Form.RadioButtonWorkFileMov.Checked = True
             Move(session, folder, "", "a")
             Assert.Equal({session.Form.Resources.GetMessage(201)}, session.Shown)
+            AssertModesFree(session.Form, session.Form.ButtonMovUndo)
 
             DiffMove(session, folder, folder, "")
             Assert.Equal({session.Form.Resources.GetMessage(201)}, session.Shown)
+            AssertModesFree(session.Form, session.Form.ButtonDiffMovUndo)
             Assert.Equal({"a.txt"}, session.Names(folder))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ADiffMoveStoppedAtItsDestinationLeavesTheModesFree()
+        Using session As New FormSession
+            Dim folder As String = session.MakeFolder("work", "a.txt")
+            Dim reference As String = session.MakeFolder("reference")
+            session.Answer = DialogResult.No
+            DiffMove(session, reference, folder, Path.Combine(session.Folder, "new"))
+            AssertModesFree(session.Form, session.Form.ButtonDiffMovUndo)
+
+            session.Answer = DialogResult.Yes
+            DiffMove(session, reference, folder, Path.Combine(folder, "a.txt", "new"))
+            ' The question, then the failure to make the folder under a file.
+            Assert.Equal(2, session.Shown.Count)
+            AssertModesFree(session.Form, session.Form.ButtonDiffMovUndo)
+            Assert.Equal({"a.txt"}, session.Names(folder))
+        End Using
+    End Sub
+
+    ''' <summary>Each mode's first run moves or renames nothing, which leaves two empty slots.</summary>
+    <Theory>
+    <InlineData("RadioButtonWorkFileName", "ButtonRen", "ButtonRenUndo")>
+    <InlineData("RadioButtonWorkFolderName", "ButtonRen", "ButtonRenUndo")>
+    <InlineData("RadioButtonWorkFileMov", "ButtonMov", "ButtonMovUndo")>
+    <InlineData("RadioButtonWorkFolderMov", "ButtonMov", "ButtonMovUndo")>
+    <InlineData("RadioButtonDiffFileMov", "ButtonDiffMov", "ButtonDiffMovUndo")>
+    Public Sub NoUndoIsOfferedAfterARunThatDidNothing(mode As String, runButton As String, undoButton As String)
+        Using session As New FormSession
+            Dim folder As String = session.MakeFolder("work", "a.txt")
+            Dim control As Func(Of String, Control) = Function(name) session.Form.Controls.Find(name, True).Single()
+            With session.Form
+                .TextBoxRenInFolder.Text = folder
+                .TextBoxRenBef.Text = "zzz"
+                .TextBoxMovInFolder.Text = folder
+                .TextBoxMovOutFolder.Text = session.MakeFolder("out")
+                .TextBoxMov.Text = "zzz"
+                .TextBoxDiffMovInFolder.Text = folder
+                .TextBoxDiffMovTarFolder.Text = folder
+                .TextBoxDiffMovMovFolder.Text = session.MakeFolder("out")
+            End With
+            CType(control(mode), RadioButton).Checked = True
+            session.Click(CType(control(runButton), Button))
+            Assert.Contains("処理件数：0", session.Shown)
+
+            ' Over to another mode and back, as a user would.
+            Dim other As RadioButton = If(mode = "RadioButtonWorkFileMov", session.Form.RadioButtonWorkFileName, session.Form.RadioButtonWorkFileMov)
+            other.Checked = True
+            CType(control(mode), RadioButton).Checked = True
+            Assert.False(CType(control(undoButton), Button).Enabled)
         End Using
     End Sub
 End Class
