@@ -16,7 +16,7 @@ Friend Class IniFile
         Dim lines As New List(Of String)(File.ReadAllLines(FileName, Encoding.UTF8))
         Dim index As Integer = FindKey(lines, section, key)
         If index < 0 Then Return String.Empty
-        Return lines(index).Substring(lines(index).IndexOf("=") + 1)
+        Return lines(index).Substring(lines(index).IndexOf("=") + 1).Trim()
     End Function
 
     ''' <summary>
