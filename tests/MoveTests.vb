@@ -146,16 +146,17 @@ Public Class MoveTests
     Public Sub NoUndoIsOfferedAfterARunThatDidNothing(mode As String, runButton As String, undoButton As String)
         Using session As New FormSession
             Dim folder As String = session.MakeFolder("work", "a.txt")
+            Dim out As String = session.MakeFolder("out")
             Dim control As Func(Of String, Control) = Function(name) session.Form.Controls.Find(name, True).Single()
             With session.Form
                 .TextBoxRenInFolder.Text = folder
                 .TextBoxRenBef.Text = "zzz"
                 .TextBoxMovInFolder.Text = folder
-                .TextBoxMovOutFolder.Text = session.MakeFolder("out")
+                .TextBoxMovOutFolder.Text = out
                 .TextBoxMov.Text = "zzz"
                 .TextBoxDiffMovInFolder.Text = folder
                 .TextBoxDiffMovTarFolder.Text = folder
-                .TextBoxDiffMovMovFolder.Text = session.MakeFolder("out")
+                .TextBoxDiffMovMovFolder.Text = out
             End With
             CType(control(mode), RadioButton).Checked = True
             session.Click(CType(control(runButton), Button))
