@@ -52,6 +52,7 @@ Partial Public Class MainForm
             ComboRenZero.Enabled = True
             ComboRenSort.Enabled = True
             ComboRenAscending.Enabled = True
+            UpdateUndoButtons(0)
             IsRunning = False
             Return
         ElseIf String.IsNullOrEmpty(TextBoxRenBef.Text) Then
@@ -70,6 +71,7 @@ Partial Public Class MainForm
             ButtonRenDragDrop.Enabled = True
             ButtonRenInFolder.Enabled = True
             ButtonRen.Enabled = True
+            UpdateUndoButtons(0)
             IsRunning = False
             Return
         End If
@@ -317,11 +319,11 @@ LbContinue:
                 If Not IsNothing(History.OriginalNames) Then
                     ' When nothing was renamed, the slot added for this job is dropped so undo
                     ' does not step back to an empty job. A length of 4 shrinks to 3, and a length
-                    ' of 2 is reset to two empty slots.
+                    ' of 2 is cleared, as undo clears it.
                     If History.OriginalNames.Length > 2 Then
                         ReDim Preserve History.OriginalNames(History.OriginalNames.Length - 2)
                     Else
-                        ReDim History.OriginalNames(1)
+                        History.OriginalNames = Nothing
                     End If
                 End If
             ElseIf RadioButtonWorkFolderName.Checked = True Then
@@ -329,7 +331,7 @@ LbContinue:
                     If History.RenamedNames.Length > 2 Then
                         ReDim Preserve History.RenamedNames(History.RenamedNames.Length - 2)
                     Else
-                        ReDim History.RenamedNames(1)
+                        History.RenamedNames = Nothing
                     End If
                 End If
             End If

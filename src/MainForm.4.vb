@@ -54,6 +54,7 @@ Partial Public Class MainForm
                 ButtonMovInFolder.Enabled = True
                 ButtonMovOutFolder.Enabled = True
                 ButtonMov.Enabled = True
+                Me.UpdateUndoButtons(1)
 
                 Me.IsRunning = False
                 Exit Sub
@@ -84,6 +85,7 @@ Partial Public Class MainForm
                         ButtonMovInFolder.Enabled = True
                         ButtonMovOutFolder.Enabled = True
                         ButtonMov.Enabled = True
+                        Me.UpdateUndoButtons(1)
 
                         Me.IsRunning = False
                         Exit Sub
@@ -105,6 +107,7 @@ Partial Public Class MainForm
                     ButtonMovInFolder.Enabled = True
                     ButtonMovOutFolder.Enabled = True
                     ButtonMov.Enabled = True
+                    Me.UpdateUndoButtons(1)
 
                     Me.IsRunning = False
                     Exit Sub
@@ -220,11 +223,11 @@ Partial Public Class MainForm
                     If IsNothing(Me.History.MoveHistory) = False Then
                         ' A run that moved nothing drops its empty batch so undo targets the
                         ' previous one. Example: length 3 shrinks to 2. A single-batch history is
-                        ' reset to two empty slots instead.
+                        ' cleared instead.
                         If Me.History.MoveHistory.Length > 2 Then
                             ReDim Preserve Me.History.MoveHistory(Me.History.MoveHistory.Length - 2)
                         Else
-                            ReDim Me.History.MoveHistory(1)
+                            Me.History.MoveHistory = Nothing
                         End If
                     End If
                 ElseIf Me.RadioButtonWorkFolderMov.Checked Then
@@ -232,7 +235,7 @@ Partial Public Class MainForm
                         If Me.History.UndoHistory.Length > 2 Then
                             ReDim Preserve Me.History.UndoHistory(Me.History.UndoHistory.Length - 2)
                         Else
-                            ReDim Me.History.UndoHistory(1)
+                            Me.History.UndoHistory = Nothing
                         End If
                     End If
                 End If

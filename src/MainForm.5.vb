@@ -430,12 +430,11 @@ Partial Public Class MainForm
                 If Not IsNothing(History.Mappings) Then
                     ' With no moves, the empty dictionary added for this run is dropped. For
                     ' example, length 3 is cut back to upper bound 1, giving length 2. If that
-                    ' dictionary was the only one, ReDim without Preserve leaves both slots
-                    ' Nothing.
+                    ' dictionary was the only one, the history is cleared.
                     If History.Mappings.Length > 2 Then
                         ReDim Preserve History.Mappings(History.Mappings.Length - 2)
                     Else
-                        ReDim History.Mappings(1)
+                        History.Mappings = Nothing
                     End If
                 End If
 

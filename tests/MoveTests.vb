@@ -119,6 +119,39 @@ Public Class MoveTests
     End Sub
 
     <Fact>
+    Public Sub ARunStoppedBeforeItStartsKeepsTheUndoOfTheRunBefore()
+        Using session As New FormSession
+            Dim folder As String = session.MakeFolder("work", "a.txt", "b.txt")
+            Dim out As String = session.MakeFolder("out")
+            With session.Form
+                .TextBoxRenInFolder.Text = folder
+                .TextBoxRenBef.Text = "a"
+                .TextBoxRenAft.Text = "c"
+                session.Click(.ButtonRen)
+                .TextBoxRenBef.Text = ""
+                session.Click(.ButtonRen)
+                Assert.Equal({.Resources.GetMessage(203)}, session.Shown)
+                Assert.True(.ButtonRenUndo.Enabled)
+                .TextBoxRenInFolder.Text = ""
+                session.Click(.ButtonRen)
+                Assert.True(.ButtonRenUndo.Enabled)
+
+                .RadioButtonWorkFileMov.Checked = True
+                Move(session, folder, out, "b")
+                Move(session, folder, "", "b")
+                Assert.True(.ButtonMovUndo.Enabled)
+                session.Answer = DialogResult.No
+                Move(session, folder, Path.Combine(session.Folder, "new"), "b")
+                Assert.True(.ButtonMovUndo.Enabled)
+                session.Answer = DialogResult.Yes
+                Move(session, folder, Path.Combine(folder, "c.txt", "new"), "b")
+                Assert.Equal(2, session.Shown.Count)
+                Assert.True(.ButtonMovUndo.Enabled)
+            End With
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ADiffMoveStoppedAtItsDestinationLeavesTheModesFree()
         Using session As New FormSession
             Dim folder As String = session.MakeFolder("work", "a.txt")
@@ -136,7 +169,8 @@ Public Class MoveTests
         End Using
     End Sub
 
-    ''' <summary>Each mode's first run moves or renames nothing, which leaves two empty slots.</summary>
+    ''' <summary>Each mode's first run moves or renames nothing, which leaves no history, so the
+    ''' next run that does something offers one undo.</summary>
     <Theory>
     <InlineData("RadioButtonWorkFileName", "ButtonRen", "ButtonRenUndo")>
     <InlineData("RadioButtonWorkFolderName", "ButtonRen", "ButtonRenUndo")>
@@ -146,6 +180,7 @@ Public Class MoveTests
     Public Sub NoUndoIsOfferedAfterARunThatDidNothing(mode As String, runButton As String, undoButton As String)
         Using session As New FormSession
             Dim folder As String = session.MakeFolder("work", "a.txt")
+            Directory.CreateDirectory(Path.Combine(folder, "a"))
             Dim out As String = session.MakeFolder("out")
             Dim control As Func(Of String, Control) = Function(name) session.Form.Controls.Find(name, True).Single()
             With session.Form
@@ -167,6 +202,16 @@ Public Class MoveTests
             other.Checked = True
             CType(control(mode), RadioButton).Checked = True
             Assert.False(CType(control(undoButton), Button).Enabled)
+
+            With session.Form
+                .TextBoxRenBef.Text = "a"
+                .TextBoxRenAft.Text = "b"
+                .TextBoxMov.Text = "a"
+                .TextBoxDiffMovInFolder.Text = session.MakeFolder("reference")
+            End With
+            session.Click(CType(control(runButton), Button))
+            Assert.Contains("処理件数：1", session.Shown)
+            Assert.Equal("元に戻す(1)", CType(control(undoButton), Button).Text)
         End Using
     End Sub
 End Class
