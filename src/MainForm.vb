@@ -85,10 +85,9 @@ Partial Public Class MainForm
     Private Sub UpdateUndoButtons(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButtonWorkFolderMov.CheckedChanged, RadioButtonWorkFolderName.CheckedChanged, RadioButtonWorkFileMov.CheckedChanged, RadioButtonWorkFileName.CheckedChanged
         Try
             If RadioButtonWorkFileName.Checked Then
-                ' A history with one entry or none, or with Nothing in its last entry, offers no
-                ' undo. The count shows the entries beyond the first, so a length of 4 shows
-                ' 元に戻す(3).
-                If IsNothing(History.OriginalNames) OrElse History.OriginalNames.Length <= 1 OrElse IsNothing(History.OriginalNames(History.OriginalNames.Length - 1)) Then
+                ' A history with one entry or none offers no undo. The count shows the entries
+                ' beyond the first, so a length of 4 shows 元に戻す(3).
+                If IsNothing(History.OriginalNames) OrElse History.OriginalNames.Length <= 1 Then
                     ButtonRenUndo.Enabled = False
                     ButtonRenUndo.Text = "元に戻す"
                 Else
@@ -99,7 +98,7 @@ Partial Public Class MainForm
                 ' The label text is the only thing that tells file move apart from folder move on
                 ' the shared panel.
                 LabelMov.Text = "移動対象ファイル名の部分指定"
-                If IsNothing(History.MoveHistory) OrElse History.MoveHistory.Length <= 1 OrElse IsNothing(History.MoveHistory(History.MoveHistory.Length - 1)) Then
+                If IsNothing(History.MoveHistory) OrElse History.MoveHistory.Length <= 1 Then
                     ButtonMovUndo.Enabled = False
                     ButtonMovUndo.Text = "元に戻す"
                 Else
@@ -107,7 +106,7 @@ Partial Public Class MainForm
                     ButtonMovUndo.Text = "元に戻す(" & (History.MoveHistory.Length - 1) & ")"
                 End If
             ElseIf RadioButtonWorkFolderName.Checked Then
-                If IsNothing(History.RenamedNames) OrElse History.RenamedNames.Length <= 1 OrElse IsNothing(History.RenamedNames(History.RenamedNames.Length - 1)) Then
+                If IsNothing(History.RenamedNames) OrElse History.RenamedNames.Length <= 1 Then
                     ButtonRenUndo.Enabled = False
                     ButtonRenUndo.Text = "元に戻す"
                 Else
@@ -116,7 +115,7 @@ Partial Public Class MainForm
                 End If
             ElseIf RadioButtonWorkFolderMov.Checked Then
                 LabelMov.Text = "移動対象フォルダー名の部分指定"
-                If IsNothing(History.UndoHistory) OrElse History.UndoHistory.Length <= 1 OrElse IsNothing(History.UndoHistory(History.UndoHistory.Length - 1)) Then
+                If IsNothing(History.UndoHistory) OrElse History.UndoHistory.Length <= 1 Then
                     ButtonMovUndo.Enabled = False
                     ButtonMovUndo.Text = "元に戻す"
                 Else
@@ -124,7 +123,7 @@ Partial Public Class MainForm
                     ButtonMovUndo.Text = "元に戻す(" & (History.UndoHistory.Length - 1) & ")"
                 End If
             ElseIf RadioButtonDiffFileMov.Checked Then
-                If IsNothing(History.Mappings) OrElse History.Mappings.Length <= 1 OrElse IsNothing(History.Mappings(History.Mappings.Length - 1)) Then
+                If IsNothing(History.Mappings) OrElse History.Mappings.Length <= 1 Then
                     ButtonDiffMovUndo.Enabled = False
                     ButtonDiffMovUndo.Text = "元に戻す"
                 Else
