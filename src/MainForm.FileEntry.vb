@@ -1,8 +1,3 @@
-Imports System.Drawing.Drawing2D
-Imports System.Runtime.InteropServices.ComTypes
-
-Imports IWshRuntimeLibrary
-
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 

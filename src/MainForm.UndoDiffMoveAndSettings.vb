@@ -1,8 +1,5 @@
 Imports System.IO
 
-
-Imports System.Runtime.InteropServices
-
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
