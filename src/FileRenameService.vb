@@ -23,18 +23,18 @@ Public Class FileRenameService
             ' New Byte(0) {} has upper bound 0, so Buffer holds one zero byte rather than being
             ' empty.
             session.Buffer = New Byte(0) {}
-            session.CurrentFile = ""
-            session.OriginalNames = Nothing
-            session.RenamedNames = Nothing
-            session.IsMoveMode = False
+            session.RenameFolder = ""
+            session.FileRenameHistory = Nothing
+            session.FolderRenameHistory = Nothing
+            session.HeadMacroWarned = False
             session.SourceFolder = ""
             session.TargetFolder = ""
-            session.MoveHistory = Nothing
-            session.UndoHistory = Nothing
-            session.ReplaceText = ""
-            session.SearchText = ""
-            session.MacroText = ""
-            session.Mappings = Nothing
+            session.FileMoveHistory = Nothing
+            session.FolderMoveHistory = Nothing
+            session.DiffReferenceFolder = ""
+            session.DiffTargetFolder = ""
+            session.DiffDestinationFolder = ""
+            session.DiffMoveHistory = Nothing
             ' Resetting a session also sets LogFolder, with a trailing separator so a file name
             ' can be appended directly, e.g. "<startup>\log\" & name & LogExtension.
             LogFolder = Application.StartupPath & System.IO.Path.DirectorySeparatorChar & "log" & System.IO.Path.DirectorySeparatorChar
@@ -279,18 +279,18 @@ Public Class FileRenameService
         Friend HasError As Boolean
         Friend LogText As String
         Friend Buffer() As Byte
-        Friend CurrentFile As String
-        Friend OriginalNames() As Dictionary(Of String, String)
-        Friend RenamedNames() As Dictionary(Of String, String)
-        Friend IsMoveMode As Boolean
+        Friend RenameFolder As String
+        Friend FileRenameHistory() As Dictionary(Of String, String)
+        Friend FolderRenameHistory() As Dictionary(Of String, String)
+        Friend HeadMacroWarned As Boolean
         Friend SourceFolder As String
         Friend TargetFolder As String
-        Friend MoveHistory() As Dictionary(Of String, String)
-        Friend UndoHistory() As Dictionary(Of String, String)
-        Friend ReplaceText As String
-        Friend SearchText As String
-        Friend MacroText As String
-        Friend Mappings() As Dictionary(Of String, String)
+        Friend FileMoveHistory() As Dictionary(Of String, String)
+        Friend FolderMoveHistory() As Dictionary(Of String, String)
+        Friend DiffReferenceFolder As String
+        Friend DiffTargetFolder As String
+        Friend DiffDestinationFolder As String
+        Friend DiffMoveHistory() As Dictionary(Of String, String)
         Friend Count As Integer
     End Structure
 

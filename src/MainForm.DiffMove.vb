@@ -157,9 +157,8 @@ Partial Public Class MainForm
 
 
     Private Sub SaveInFolderSetting(sender As Object, e As System.EventArgs) Handles TextBoxDiffMovInFolder.TextChanged
-        ' ReplaceText holds the reference folder, whose file names decide what stays in the
-        ' target folder.
-        History.ReplaceText = TextBoxDiffMovInFolder.Text
+        ' The reference folder's file names decide what stays in the target folder.
+        History.DiffReferenceFolder = TextBoxDiffMovInFolder.Text
     End Sub
 
     Private Sub SelectAllInFolderOnKey(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBoxDiffMovInFolder.KeyDown
@@ -172,8 +171,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SaveTargetFolderSetting(sender As Object, e As System.EventArgs) Handles TextBoxDiffMovTarFolder.TextChanged
-        ' SearchText holds the target folder whose files are moved.
-        History.SearchText = TextBoxDiffMovTarFolder.Text
+        ' The target folder is the one whose files are moved.
+        History.DiffTargetFolder = TextBoxDiffMovTarFolder.Text
     End Sub
 
     Private Sub SelectAllTargetFolderOnKey(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBoxDiffMovTarFolder.KeyDown
@@ -184,8 +183,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub SaveMoveFolderSetting(sender As Object, e As System.EventArgs) Handles TextBoxDiffMovMovFolder.TextChanged
-        ' MacroText holds the destination folder, which may be created when the run starts.
-        History.MacroText = TextBoxDiffMovMovFolder.Text
+        ' The destination folder may be created when the run starts.
+        History.DiffDestinationFolder = TextBoxDiffMovMovFolder.Text
     End Sub
 
     Private Sub SelectAllMoveFolderOnKey(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles TextBoxDiffMovMovFolder.KeyDown
@@ -225,7 +224,7 @@ Partial Public Class MainForm
             ButtonDiffMovUndo.Enabled = False
 
             '参照元のフォルダが存在しない
-            If History.ReplaceText = String.Empty Or History.SearchText = String.Empty Or History.MacroText = String.Empty Then
+            If History.DiffReferenceFolder = String.Empty Or History.DiffTargetFolder = String.Empty Or History.DiffDestinationFolder = String.Empty Then
                 Messages.ShowMessage(Resources.GetMessage(201), MessageBoxIcon.Error)
 
                 RadioButtonWorkFileName.Enabled = True
@@ -249,7 +248,7 @@ Partial Public Class MainForm
             End If
 
             '移動先のフォルダーが存在しない
-            If Not Directory.Exists(History.MacroText) Then
+            If Not Directory.Exists(History.DiffDestinationFolder) Then
 
                 Dim answer As System.Windows.Forms.DialogResult
 
@@ -261,7 +260,7 @@ Partial Public Class MainForm
                 If answer = Windows.Forms.DialogResult.Yes Then
                     Try
                         'フォルダを作成
-                        Directory.CreateDirectory(History.MacroText)
+                        Directory.CreateDirectory(History.DiffDestinationFolder)
 
                     Catch ex As Exception
                         Messages.ShowMessage(Resources.GetMessage(304) & System.Environment.NewLine & ex.Message, MessageBoxIcon.Error)
@@ -315,35 +314,36 @@ Partial Public Class MainForm
                 Dim logFileName As String = DateTime.Now.ToString("yyyyMMdd") & ".log"
 
                 'アンドゥの準備
-                If Not IsNothing(History.Mappings) Then
+                If Not IsNothing(History.DiffMoveHistory) Then
                     ' Grows the array by one and gives the new last slot an empty dictionary,
                     ' so the current run's moves always go into the last element. For example,
                     ' length 2 becomes length 3 and the new dictionary sits at index 2.
-                    ReDim Preserve History.Mappings(History.Mappings.Length)
-                    History.Mappings(History.Mappings.Length - 1) = New Dictionary(Of String, String)
+                    ReDim Preserve History.DiffMoveHistory(History.DiffMoveHistory.Length)
+                    History.DiffMoveHistory(History.DiffMoveHistory.Length - 1) = New Dictionary(Of String, String)
                 Else
                     ' On first use this makes two slots, 0 and 1, and fills only index 1.
-                    ' Index 0 is never given a dictionary here, so any reader of Mappings must
+                    ' Index 0 is never given a dictionary here, so any reader of DiffMoveHistory must
                     ' allow Nothing entries.
-                    ReDim History.Mappings(1)
-                    History.Mappings(1) = New Dictionary(Of String, String)
+                    ReDim History.DiffMoveHistory(1)
+                    History.DiffMoveHistory(1) = New Dictionary(Of String, String)
                 End If
 
                 '何の作業かわかるヘッダーを入れる
                 logText = "DTM:" & DateTime.Now.ToString("yyyy/MM/dd HH:mm") & System.Environment.NewLine
                 logText = logText & "JOB:FILE_DIFF_MOVE" & System.Environment.NewLine
-                ' The text boxes are kept equal to ReplaceText, SearchText and MacroText by
-                ' the TextChanged handlers, so the header records the folders actually used.
+                ' The text boxes are kept equal to DiffReferenceFolder, DiffTargetFolder and
+                ' DiffDestinationFolder by the TextChanged handlers, so the header records the
+                ' folders actually used.
                 logText = logText & "REF:" & TextBoxDiffMovInFolder.Text & System.Environment.NewLine + "TAR:" & TextBoxDiffMovTarFolder.Text & System.Environment.NewLine + "MOV:" & TextBoxDiffMovMovFolder.Text & System.Environment.NewLine
 
                 Thread.Sleep(500)
 
                 moveCount = 0
 
-                ' ReplaceText and SearchText were checked only for being empty. A missing
-                ' reference or target folder throws here or at the loop and lands in the outer
-                ' Catch, with moveCount still 0.
-                Dim refFiles As String() = Directory.GetFiles(History.ReplaceText)
+                ' DiffReferenceFolder and DiffTargetFolder were checked only for being empty. A
+                ' missing reference or target folder throws here or at the loop and lands in the
+                ' outer Catch, with moveCount still 0.
+                Dim refFiles As String() = Directory.GetFiles(History.DiffReferenceFolder)
 
                 Dim fileName As String
                 Dim destPath As String
@@ -351,7 +351,7 @@ Partial Public Class MainForm
                 '検索ファイル名に重複があったら後者を採用するので問題ないHashset
                 Dim refNames As New HashSet(Of String)(refFiles.[Select](Function(f) Path.GetFileName(f)), StringComparer.OrdinalIgnoreCase)
 
-                For Each targetFile As String In Directory.GetFiles(History.SearchText)
+                For Each targetFile As String In Directory.GetFiles(History.DiffTargetFolder)
                     ' DoEvents lets UI messages, including clicks, run during the loop.
                     ' IsRunning and the disabled controls are what stop a second run from
                     ' starting inside this one.
@@ -363,13 +363,13 @@ Partial Public Class MainForm
 
                         If Not refNames.Contains(fileName) Then
 
-                            destPath = Path.Combine(History.MacroText, fileName)
+                            destPath = Path.Combine(History.DiffDestinationFolder, fileName)
 
                             'ファイル移動
                             File.Move(targetFile, destPath)
 
                             'アンドゥの追加
-                            History.Mappings(History.Mappings.Length - 1).Add(destPath, targetFile)
+                            History.DiffMoveHistory(History.DiffMoveHistory.Length - 1).Add(destPath, targetFile)
 
                             ' Each move is logged as two quoted paths, source then
                             ' destination, separated by one space.
@@ -383,11 +383,11 @@ Partial Public Class MainForm
                         'エラーメッセージ
                         Messages.ShowMessage("エラーが発生したので処理を中止しました。" & vbNewLine & "ファイル名：" & fileName, MessageBoxIcon.Error)
 
-                        logText = logText & "ERR:REF:" & History.ReplaceText & System.Environment.NewLine
+                        logText = logText & "ERR:REF:" & History.DiffReferenceFolder & System.Environment.NewLine
                         logText = logText & "ERR:TAR:" & targetFile & System.Environment.NewLine
                         ' Shows the intended destination, built from the destination folder
                         ' and the file name.
-                        logText = logText & "ERR:OUT:" & History.MacroText & System.IO.Path.DirectorySeparatorChar & fileName & System.Environment.NewLine
+                        logText = logText & "ERR:OUT:" & History.DiffDestinationFolder & System.IO.Path.DirectorySeparatorChar & fileName & System.Environment.NewLine
                         ' Line breaks in the exception text are replaced by spaces so each ERR
                         ' entry stays on a single log line.
                         logText = logText & "ERR:MSG:" & Replace(ex.Message, System.Environment.NewLine, Space(1)) & System.Environment.NewLine
@@ -412,7 +412,7 @@ Partial Public Class MainForm
 
             Catch ex As Exception
                 ' If this is reached after some moves, for example when AppendAllText fails,
-                ' those moves are still in Mappings and moveCount, but no log text is written
+                ' those moves are still in DiffMoveHistory and moveCount, but no log text is written
                 ' for them.
                 Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)
 
@@ -427,14 +427,14 @@ Partial Public Class MainForm
                 Messages.ShowMessage("処理件数：0", MessageBoxIcon.Information)
 
                 'アンドゥの準備
-                If Not IsNothing(History.Mappings) Then
+                If Not IsNothing(History.DiffMoveHistory) Then
                     ' With no moves, the empty dictionary added for this run is dropped. For
                     ' example, length 3 is cut back to upper bound 1, giving length 2. If that
                     ' dictionary was the only one, the history is cleared.
-                    If History.Mappings.Length > 2 Then
-                        ReDim Preserve History.Mappings(History.Mappings.Length - 2)
+                    If History.DiffMoveHistory.Length > 2 Then
+                        ReDim Preserve History.DiffMoveHistory(History.DiffMoveHistory.Length - 2)
                     Else
-                        History.Mappings = Nothing
+                        History.DiffMoveHistory = Nothing
                     End If
                 End If
 

@@ -118,19 +118,19 @@ Partial Public Class MainForm
                 logFileName = System.DateTime.Now.ToString("yyyyMMdd") & ".log"
 
                 If Me.RadioButtonWorkFileMov.Checked Then
-                    If IsNothing(Me.History.MoveHistory) = False Then
+                    If IsNothing(Me.History.FileMoveHistory) = False Then
                         ' Growing by one keeps earlier batches and puts the new, empty batch at
                         ' index Length - 1, which every later step treats as the current batch.
                         ' Example: length 3 becomes 4, and the new dictionary goes into index 3.
-                        ReDim Preserve Me.History.MoveHistory(Me.History.MoveHistory.Length)
-                        Me.History.MoveHistory(Me.History.MoveHistory.Length - 1) = New Dictionary(Of String, String)
+                        ReDim Preserve Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length)
+                        Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1) = New Dictionary(Of String, String)
                     Else
                         ' A fresh history has length 2 with the batch in index 1, so index 0 stays
                         ' Nothing and a history with one batch always has length 2.
-                        ReDim Me.History.MoveHistory(1)
+                        ReDim Me.History.FileMoveHistory(1)
                         ' Each batch maps destination path to original path, which is the
                         ' direction undo needs to move items back.
-                        Me.History.MoveHistory(1) = New Dictionary(Of String, String)
+                        Me.History.FileMoveHistory(1) = New Dictionary(Of String, String)
                     End If
                     items = System.IO.Directory.GetFiles(Me.History.SourceFolder)
 
@@ -138,12 +138,12 @@ Partial Public Class MainForm
                     logText = "DTM:" & System.DateTime.Now.ToString("yyyy/MM/dd HH:mm") & Environment.NewLine
                     logText &= "JOB:FILE_MOVE" & Environment.NewLine
                 ElseIf Me.RadioButtonWorkFolderMov.Checked Then
-                    If IsNothing(Me.History.UndoHistory) = False Then
-                        ReDim Preserve Me.History.UndoHistory(Me.History.UndoHistory.Length)
-                        Me.History.UndoHistory(Me.History.UndoHistory.Length - 1) = New Dictionary(Of String, String)
+                    If IsNothing(Me.History.FolderMoveHistory) = False Then
+                        ReDim Preserve Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length)
+                        Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1) = New Dictionary(Of String, String)
                     Else
-                        ReDim Me.History.UndoHistory(1)
-                        Me.History.UndoHistory(1) = New Dictionary(Of String, String)
+                        ReDim Me.History.FolderMoveHistory(1)
+                        Me.History.FolderMoveHistory(1) = New Dictionary(Of String, String)
                     End If
                     items = System.IO.Directory.GetDirectories(Me.History.SourceFolder)
 
@@ -173,10 +173,10 @@ Partial Public Class MainForm
                                 System.IO.File.Move(itemPath, Me.History.TargetFolder & IO.Path.DirectorySeparatorChar & fileName)
                                 ' The move happens before the history entry is recorded, so the
                                 ' history holds only items that actually left the source folder.
-                                Me.History.MoveHistory(Me.History.MoveHistory.Length - 1).Add(Me.History.TargetFolder & IO.Path.DirectorySeparatorChar & fileName, itemPath)
+                                Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1).Add(Me.History.TargetFolder & IO.Path.DirectorySeparatorChar & fileName, itemPath)
                             ElseIf Me.RadioButtonWorkFolderMov.Checked Then
                                 System.IO.Directory.Move(itemPath, Me.History.TargetFolder & IO.Path.DirectorySeparatorChar & fileName)
-                                Me.History.UndoHistory(Me.History.UndoHistory.Length - 1).Add(Me.History.TargetFolder & IO.Path.DirectorySeparatorChar & fileName, itemPath)
+                                Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1).Add(Me.History.TargetFolder & IO.Path.DirectorySeparatorChar & fileName, itemPath)
                             End If
 
                             ' Each moved item is logged as the quoted source path and the quoted
@@ -220,22 +220,22 @@ Partial Public Class MainForm
                 Me.Messages.ShowMessage("処理件数：0", MessageBoxIcon.Information)
 
                 If Me.RadioButtonWorkFileMov.Checked Then
-                    If IsNothing(Me.History.MoveHistory) = False Then
+                    If IsNothing(Me.History.FileMoveHistory) = False Then
                         ' A run that moved nothing drops its empty batch so undo targets the
                         ' previous one. Example: length 3 shrinks to 2. A single-batch history is
                         ' cleared instead.
-                        If Me.History.MoveHistory.Length > 2 Then
-                            ReDim Preserve Me.History.MoveHistory(Me.History.MoveHistory.Length - 2)
+                        If Me.History.FileMoveHistory.Length > 2 Then
+                            ReDim Preserve Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 2)
                         Else
-                            Me.History.MoveHistory = Nothing
+                            Me.History.FileMoveHistory = Nothing
                         End If
                     End If
                 ElseIf Me.RadioButtonWorkFolderMov.Checked Then
-                    If IsNothing(Me.History.UndoHistory) = False Then
-                        If Me.History.UndoHistory.Length > 2 Then
-                            ReDim Preserve Me.History.UndoHistory(Me.History.UndoHistory.Length - 2)
+                    If IsNothing(Me.History.FolderMoveHistory) = False Then
+                        If Me.History.FolderMoveHistory.Length > 2 Then
+                            ReDim Preserve Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 2)
                         Else
-                            Me.History.UndoHistory = Nothing
+                            Me.History.FolderMoveHistory = Nothing
                         End If
                     End If
                 End If
@@ -300,10 +300,10 @@ Partial Public Class MainForm
 
             If Me.RadioButtonWorkFileMov.Checked Then
                 ' Undo only reads the newest batch; older batches wait until this one is empty.
-                targets = Me.History.MoveHistory(Me.History.MoveHistory.Length - 1).Keys.ToArray
+                targets = Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1).Keys.ToArray
                 logText &= "UNDO:FILE_MOVE" & Environment.NewLine
             ElseIf Me.RadioButtonWorkFolderMov.Checked Then
-                targets = Me.History.UndoHistory(Me.History.UndoHistory.Length - 1).Keys.ToArray
+                targets = Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1).Keys.ToArray
                 logText &= "UNDO:FOLDER_MOVE" & Environment.NewLine
             Else
                 logText &= "UNDO:Unknown" & Environment.NewLine
@@ -317,21 +317,21 @@ Partial Public Class MainForm
 
                     Application.DoEvents()
                     If Me.RadioButtonWorkFileMov.Checked Then
-                        System.IO.File.Move(target, Me.History.MoveHistory(Me.History.MoveHistory.Length - 1).Item(target))
+                        System.IO.File.Move(target, Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1).Item(target))
 
-                        logText &= """" & target & """" & Space(1) & """" & Me.History.MoveHistory(Me.History.MoveHistory.Length - 1).Item(target) & """" & Environment.NewLine
+                        logText &= """" & target & """" & Space(1) & """" & Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1).Item(target) & """" & Environment.NewLine
 
                         ' Each restored entry is removed, so a repeated undo after a partial
                         ' failure retries only the entries that failed.
-                        Me.History.MoveHistory(Me.History.MoveHistory.Length - 1).Remove(target)
+                        Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1).Remove(target)
                     ElseIf Me.RadioButtonWorkFolderMov.Checked Then
                         ' Undo fails for an entry if something now occupies its original path; the
                         ' entry then stays in the batch.
-                        System.IO.Directory.Move(target, Me.History.UndoHistory(Me.History.UndoHistory.Length - 1).Item(target))
+                        System.IO.Directory.Move(target, Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1).Item(target))
 
-                        logText &= """" & target & """" & Space(1) & """" & Me.History.UndoHistory(Me.History.UndoHistory.Length - 1).Item(target) & """" & Environment.NewLine
+                        logText &= """" & target & """" & Space(1) & """" & Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1).Item(target) & """" & Environment.NewLine
 
-                        Me.History.UndoHistory(Me.History.UndoHistory.Length - 1).Remove(target)
+                        Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1).Remove(target)
                     End If
 
                     successCount += 1
@@ -341,39 +341,39 @@ Partial Public Class MainForm
 
                     If Me.RadioButtonWorkFileMov.Checked Then
                         logText &= "ERR:IN:" & target & Environment.NewLine
-                        logText &= "ERR:OUT:" & Me.History.MoveHistory(Me.History.MoveHistory.Length - 1).Item(target) & Environment.NewLine
+                        logText &= "ERR:OUT:" & Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1).Item(target) & Environment.NewLine
                         logText &= "ERR:MSG:" & Replace(ex.Message, Environment.NewLine, Space(1)) & Environment.NewLine
                     ElseIf Me.RadioButtonWorkFolderMov.Checked Then
                         logText &= "ERR:IN:" & target & Environment.NewLine
-                        logText &= "ERR:OUT:" & Me.History.UndoHistory(Me.History.UndoHistory.Length - 1).Item(target) & Environment.NewLine
+                        logText &= "ERR:OUT:" & Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1).Item(target) & Environment.NewLine
                         logText &= "ERR:MSG:" & Replace(ex.Message, Environment.NewLine, Space(1)) & Environment.NewLine
                     End If
                 End Try
             Next
 
             If Me.RadioButtonWorkFileMov.Checked Then
-                If IsNothing(Me.History.MoveHistory) = False Then
+                If IsNothing(Me.History.FileMoveHistory) = False Then
                     ' The batch is popped only once every entry has been restored. Example: length
                     ' 3 drops to 2 and undo stays enabled. At length 2 the whole history is
                     ' cleared.
-                    If Me.History.MoveHistory(Me.History.MoveHistory.Length - 1).Count < 1 Then
-                        If Me.History.MoveHistory.Length > 2 Then
-                            ReDim Preserve Me.History.MoveHistory(Me.History.MoveHistory.Length - 2)
+                    If Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 1).Count < 1 Then
+                        If Me.History.FileMoveHistory.Length > 2 Then
+                            ReDim Preserve Me.History.FileMoveHistory(Me.History.FileMoveHistory.Length - 2)
                             ButtonMovUndo.Enabled = True
                         Else
-                            Me.History.MoveHistory = Nothing
+                            Me.History.FileMoveHistory = Nothing
                             ButtonMovUndo.Enabled = False
                         End If
                     End If
                 End If
             ElseIf Me.RadioButtonWorkFolderMov.Checked Then
-                If IsNothing(Me.History.UndoHistory) = False Then
-                    If Me.History.UndoHistory(Me.History.UndoHistory.Length - 1).Count < 1 Then
-                        If Me.History.UndoHistory.Length > 2 Then
-                            ReDim Preserve Me.History.UndoHistory(Me.History.UndoHistory.Length - 2)
+                If IsNothing(Me.History.FolderMoveHistory) = False Then
+                    If Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 1).Count < 1 Then
+                        If Me.History.FolderMoveHistory.Length > 2 Then
+                            ReDim Preserve Me.History.FolderMoveHistory(Me.History.FolderMoveHistory.Length - 2)
                             ButtonMovUndo.Enabled = True
                         Else
-                            Me.History.UndoHistory = Nothing
+                            Me.History.FolderMoveHistory = Nothing
                             ButtonMovUndo.Enabled = False
                         End If
                     End If

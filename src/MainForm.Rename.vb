@@ -36,7 +36,7 @@ Partial Public Class MainForm
         ButtonRenUndo.Enabled = False
 
         ' A target folder and a search text are both required before anything is read from disk.
-        If History.CurrentFile = String.Empty Then
+        If History.RenameFolder = String.Empty Then
             Messages.ShowMessage(Resources.GetMessage(201), MessageBoxIcon.Error)
             RadioButtonWorkFileName.Enabled = True
             RadioButtonWorkFileMov.Enabled = True
@@ -88,17 +88,17 @@ Partial Public Class MainForm
                 ' Each job adds one dictionary at the end of the history array. A new array is
                 ' created with upper bound 1, so index 0 stays unused and the first job sits at
                 ' index 1.
-                If Not IsNothing(History.OriginalNames) Then
+                If Not IsNothing(History.FileRenameHistory) Then
                     ' Growing to upper bound Length adds exactly one slot: a length of 3 becomes
                     ' 4, and the new job goes at index 3.
-                    ReDim Preserve History.OriginalNames(History.OriginalNames.Length)
-                    History.OriginalNames(History.OriginalNames.Length - 1) = New Dictionary(Of String, String)
+                    ReDim Preserve History.FileRenameHistory(History.FileRenameHistory.Length)
+                    History.FileRenameHistory(History.FileRenameHistory.Length - 1) = New Dictionary(Of String, String)
                 Else
-                    ReDim History.OriginalNames(1)
-                    History.OriginalNames(1) = New Dictionary(Of String, String)
+                    ReDim History.FileRenameHistory(1)
+                    History.FileRenameHistory(1) = New Dictionary(Of String, String)
                 End If
 
-                Dim files As String() = System.IO.Directory.GetFiles(History.CurrentFile)
+                Dim files As String() = System.IO.Directory.GetFiles(History.RenameFolder)
                 ' An empty folder gives ReDim entries(-1), a zero-length array, so the loop
                 ' renames nothing.
                 ReDim entries(files.Count - 1)
@@ -115,15 +115,15 @@ Partial Public Class MainForm
                 logText = logText & "JOB:FILE_RENAME" & Environment.NewLine
             ElseIf RadioButtonWorkFolderName.Checked = True Then
 
-                If Not IsNothing(History.RenamedNames) Then
-                    ReDim Preserve History.RenamedNames(History.RenamedNames.Length)
-                    History.RenamedNames(History.RenamedNames.Length - 1) = New Dictionary(Of String, String)
+                If Not IsNothing(History.FolderRenameHistory) Then
+                    ReDim Preserve History.FolderRenameHistory(History.FolderRenameHistory.Length)
+                    History.FolderRenameHistory(History.FolderRenameHistory.Length - 1) = New Dictionary(Of String, String)
                 Else
-                    ReDim History.RenamedNames(1)
-                    History.RenamedNames(1) = New Dictionary(Of String, String)
+                    ReDim History.FolderRenameHistory(1)
+                    History.FolderRenameHistory(1) = New Dictionary(Of String, String)
                 End If
 
-                Dim folders As String() = IO.Directory.GetDirectories(History.CurrentFile)
+                Dim folders As String() = IO.Directory.GetDirectories(History.RenameFolder)
                 ReDim entries(folders.Length - 1)
 
                 Dim index As Integer = 0
@@ -275,10 +275,10 @@ ReNuByWF:
 ' path as its value, so undo can move each item back.
 ReNmByFL:           If RadioButtonWorkFileName.Checked = True Then
                         System.IO.File.Move(entry.Path, newPath)
-                        History.OriginalNames(History.OriginalNames.Length - 1).Add(newPath, entry.Path)
+                        History.FileRenameHistory(History.FileRenameHistory.Length - 1).Add(newPath, entry.Path)
                     ElseIf RadioButtonWorkFolderName.Checked = True Then
                         System.IO.Directory.Move(entry.Path, newPath)
-                        History.RenamedNames(History.RenamedNames.Length - 1).Add(newPath, entry.Path)
+                        History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Add(newPath, entry.Path)
                     End If
 
                     ' Each successful rename is logged as the old and new path, each in double
@@ -316,22 +316,22 @@ LbContinue:
         ElseIf renamedCount = 0 Then
             Messages.ShowMessage("処理件数：0", MessageBoxIcon.Information)
             If RadioButtonWorkFileName.Checked = True Then
-                If Not IsNothing(History.OriginalNames) Then
+                If Not IsNothing(History.FileRenameHistory) Then
                     ' When nothing was renamed, the slot added for this job is dropped so undo
                     ' does not step back to an empty job. A length of 4 shrinks to 3, and a length
                     ' of 2 is cleared, as undo clears it.
-                    If History.OriginalNames.Length > 2 Then
-                        ReDim Preserve History.OriginalNames(History.OriginalNames.Length - 2)
+                    If History.FileRenameHistory.Length > 2 Then
+                        ReDim Preserve History.FileRenameHistory(History.FileRenameHistory.Length - 2)
                     Else
-                        History.OriginalNames = Nothing
+                        History.FileRenameHistory = Nothing
                     End If
                 End If
             ElseIf RadioButtonWorkFolderName.Checked = True Then
-                If Not IsNothing(History.RenamedNames) Then
-                    If History.RenamedNames.Length > 2 Then
-                        ReDim Preserve History.RenamedNames(History.RenamedNames.Length - 2)
+                If Not IsNothing(History.FolderRenameHistory) Then
+                    If History.FolderRenameHistory.Length > 2 Then
+                        ReDim Preserve History.FolderRenameHistory(History.FolderRenameHistory.Length - 2)
                     Else
-                        History.RenamedNames = Nothing
+                        History.FolderRenameHistory = Nothing
                     End If
                 End If
             End If

@@ -20,15 +20,15 @@ Partial Public Class MainForm
                     'rename
                     If RadioButtonWorkFileName.Checked = True Then
                         'ファイル名rename
-                        If Not IsNothing(History.OriginalNames) AndAlso History.OriginalNames.Length >= 2 Then
+                        If Not IsNothing(History.FileRenameHistory) AndAlso History.FileRenameHistory.Length >= 2 Then
                             ' Every list below follows this rule: fewer than two entries, or a
                             ' Nothing last entry, disables the button. Otherwise the label shows
                             ' Length - 1, so four entries read 元に戻す(3).
-                            If IsNothing(History.OriginalNames(History.OriginalNames.Length - 1)) Then
+                            If IsNothing(History.FileRenameHistory(History.FileRenameHistory.Length - 1)) Then
                                 ButtonRenUndo.Text = "元に戻す"
                                 ButtonRenUndo.Enabled = False
                             Else
-                                ButtonRenUndo.Text = "元に戻す(" & (History.OriginalNames.Length - 1) & ")"
+                                ButtonRenUndo.Text = "元に戻す(" & (History.FileRenameHistory.Length - 1) & ")"
                                 ButtonRenUndo.Enabled = True
                             End If
                         Else
@@ -36,13 +36,13 @@ Partial Public Class MainForm
                             ButtonRenUndo.Enabled = False
                         End If
                     ElseIf RadioButtonWorkFolderName.Checked = True Then
-                        ' Folder-name mode counts RenamedNames, not OriginalNames.
-                        If Not IsNothing(History.RenamedNames) AndAlso History.RenamedNames.Length >= 2 Then
-                            If IsNothing(History.RenamedNames(History.RenamedNames.Length - 1)) Then
+                        ' Folder-name mode counts FolderRenameHistory, not FileRenameHistory.
+                        If Not IsNothing(History.FolderRenameHistory) AndAlso History.FolderRenameHistory.Length >= 2 Then
+                            If IsNothing(History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)) Then
                                 ButtonRenUndo.Text = "元に戻す"
                                 ButtonRenUndo.Enabled = False
                             Else
-                                ButtonRenUndo.Text = "元に戻す(" & (History.RenamedNames.Length - 1) & ")"
+                                ButtonRenUndo.Text = "元に戻す(" & (History.FolderRenameHistory.Length - 1) & ")"
                                 ButtonRenUndo.Enabled = True
                             End If
                         Else
@@ -54,12 +54,12 @@ Partial Public Class MainForm
                 Case 1
                     'move
                     If RadioButtonWorkFileMov.Checked = True Then
-                        If Not IsNothing(History.MoveHistory) AndAlso History.MoveHistory.Length >= 2 Then
-                            If IsNothing(History.MoveHistory(History.MoveHistory.Length - 1)) Then
+                        If Not IsNothing(History.FileMoveHistory) AndAlso History.FileMoveHistory.Length >= 2 Then
+                            If IsNothing(History.FileMoveHistory(History.FileMoveHistory.Length - 1)) Then
                                 ButtonMovUndo.Text = "元に戻す"
                                 ButtonMovUndo.Enabled = False
                             Else
-                                ButtonMovUndo.Text = "元に戻す(" & (History.MoveHistory.Length - 1) & ")"
+                                ButtonMovUndo.Text = "元に戻す(" & (History.FileMoveHistory.Length - 1) & ")"
                                 ButtonMovUndo.Enabled = True
                             End If
                         Else
@@ -67,13 +67,13 @@ Partial Public Class MainForm
                             ButtonMovUndo.Enabled = False
                         End If
                     ElseIf RadioButtonWorkFolderMov.Checked = True Then
-                        ' Folder-move mode counts UndoHistory, not MoveHistory.
-                        If Not IsNothing(History.UndoHistory) AndAlso History.UndoHistory.Length >= 2 Then
-                            If IsNothing(History.UndoHistory(History.UndoHistory.Length - 1)) Then
+                        ' Folder-move mode counts FolderMoveHistory, not FileMoveHistory.
+                        If Not IsNothing(History.FolderMoveHistory) AndAlso History.FolderMoveHistory.Length >= 2 Then
+                            If IsNothing(History.FolderMoveHistory(History.FolderMoveHistory.Length - 1)) Then
                                 ButtonMovUndo.Text = "元に戻す"
                                 ButtonMovUndo.Enabled = False
                             Else
-                                ButtonMovUndo.Text = "元に戻す(" & (History.UndoHistory.Length - 1) & ")"
+                                ButtonMovUndo.Text = "元に戻す(" & (History.FolderMoveHistory.Length - 1) & ")"
                                 ButtonMovUndo.Enabled = True
                             End If
                         Else
@@ -81,15 +81,15 @@ Partial Public Class MainForm
                             ButtonMovUndo.Enabled = False
                         End If
                     End If
-                ' This case ignores the radio buttons and always reads Mappings.
+                ' This case ignores the radio buttons and always reads DiffMoveHistory.
                 Case 2
                     'move diff
-                    If Not IsNothing(History.Mappings) AndAlso History.Mappings.Length >= 2 Then
-                        If IsNothing(History.Mappings(History.Mappings.Length - 1)) Then
+                    If Not IsNothing(History.DiffMoveHistory) AndAlso History.DiffMoveHistory.Length >= 2 Then
+                        If IsNothing(History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)) Then
                             ButtonDiffMovUndo.Text = "元に戻す"
                             ButtonDiffMovUndo.Enabled = False
                         Else
-                            ButtonDiffMovUndo.Text = "元に戻す(" & (History.Mappings.Length - 1) & ")"
+                            ButtonDiffMovUndo.Text = "元に戻す(" & (History.DiffMoveHistory.Length - 1) & ")"
                             ButtonDiffMovUndo.Enabled = True
                         End If
                     Else

@@ -40,11 +40,11 @@ Partial Public Class MainForm
             Dim logfil_nam As String = System.DateTime.Now.ToString("yyyyMMdd") & ".log"
             Dim logfil_txt As String = "DTM:" & System.DateTime.Now.ToString("yyyy/MM/dd HH:mm") & Environment.NewLine
 
-            ' Only the diff-move mode reads History.Mappings. Its last element is the most recent
+            ' Only the diff-move mode reads History.DiffMoveHistory. Its last element is the most recent
             ' move set, keyed by the file's current path.
             If RadioButtonDiffFileMov.Checked = True Then
                 '前回保存した内容からのundoの場合
-                targets = History.Mappings(History.Mappings.Length - 1).Keys.ToArray
+                targets = History.DiffMoveHistory(History.DiffMoveHistory.Length - 1).Keys.ToArray
 
                 logfil_txt &= "UNDO:FILE_DIFF_MOVE" & Environment.NewLine
             Else
@@ -67,9 +67,9 @@ Partial Public Class MainForm
                     ' Each key is moved back to its stored value. Logging must come before Remove
                     ' because it reads that value. A failed move keeps its entry, so a later undo
                     ' can retry it.
-                    System.IO.File.Move(src, History.Mappings(History.Mappings.Length - 1)(src))
-                    logfil_txt &= """" & src & """" & Space(1) & """" & History.Mappings(History.Mappings.Length - 1)(src) & """" & Environment.NewLine
-                    History.Mappings(History.Mappings.Length - 1).Remove(src)
+                    System.IO.File.Move(src, History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)(src))
+                    logfil_txt &= """" & src & """" & Space(1) & """" & History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)(src) & """" & Environment.NewLine
+                    History.DiffMoveHistory(History.DiffMoveHistory.Length - 1).Remove(src)
 
                     cur_ok += 1
 
@@ -79,7 +79,7 @@ Partial Public Class MainForm
                     ' The entry is still present here, because Remove is only reached after a
                     ' successful move.
                     logfil_txt &= "ERR:IN:" & src & Environment.NewLine &
-                                    "ERR:OUT:" & History.Mappings(History.Mappings.Length - 1)(src) & Environment.NewLine &
+                                    "ERR:OUT:" & History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)(src) & Environment.NewLine &
                                     "ERR:MSG:" & Replace(ex.Message, Environment.NewLine, Space(1)) & Environment.NewLine
 
                 End Try
@@ -88,13 +88,13 @@ Partial Public Class MainForm
             ' The last move set is dropped only once every entry has been undone. With three sets,
             ' ReDim to upper bound 1 keeps two of them. With two or fewer, the whole history is
             ' cleared and undo is disabled.
-            If Not IsNothing(History.Mappings) AndAlso History.Mappings(History.Mappings.Length - 1).Count < 1 Then
+            If Not IsNothing(History.DiffMoveHistory) AndAlso History.DiffMoveHistory(History.DiffMoveHistory.Length - 1).Count < 1 Then
                 '0件になった場合はundoを無効にする
-                If History.Mappings.Length > 2 Then
-                    ReDim Preserve History.Mappings(History.Mappings.Length - 2)
+                If History.DiffMoveHistory.Length > 2 Then
+                    ReDim Preserve History.DiffMoveHistory(History.DiffMoveHistory.Length - 2)
                     ButtonDiffMovUndo.Enabled = True
                 Else
-                    History.Mappings = Nothing
+                    History.DiffMoveHistory = Nothing
                     ButtonDiffMovUndo.Enabled = False
                 End If
             End If

@@ -52,10 +52,10 @@ Partial Public Class MainForm
         If RadioButtonWorkFileName.Checked = True Then
             ' The keys are copied to an array first because the loop removes entries from the same
             ' collection.
-            widthLK_Target = History.OriginalNames(History.OriginalNames.Length - 1).Keys.ToArray
+            widthLK_Target = History.FileRenameHistory(History.FileRenameHistory.Length - 1).Keys.ToArray
             widthLK_LogData &= String.Concat("UNDO:FILE_RENAME", Environment.NewLine)
         ElseIf RadioButtonWorkFolderName.Checked = True Then
-            widthLK_Target = History.RenamedNames(History.RenamedNames.Length - 1).Keys.ToArray
+            widthLK_Target = History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Keys.ToArray
             widthLK_LogData &= String.Concat("UNDO:FOLDER_RENAME", Environment.NewLine)
         Else
             widthLK_LogData &= String.Concat("UNDO:Unknown", Environment.NewLine)
@@ -72,14 +72,14 @@ Partial Public Class MainForm
                 If RadioButtonWorkFileName.Checked = True Then
                     ' The entry is removed only after the move succeeds, so a failed item remains
                     ' and keeps the step from being dropped below.
-                    File.Move(widthLK_Val01, History.OriginalNames(History.OriginalNames.Length - 1)(widthLK_Val01))
-                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.OriginalNames(History.OriginalNames.Length - 1)(widthLK_Val01), """", Environment.NewLine)
-                    History.OriginalNames(History.OriginalNames.Length - 1).Remove(widthLK_Val01)
+                    File.Move(widthLK_Val01, History.FileRenameHistory(History.FileRenameHistory.Length - 1)(widthLK_Val01))
+                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.FileRenameHistory(History.FileRenameHistory.Length - 1)(widthLK_Val01), """", Environment.NewLine)
+                    History.FileRenameHistory(History.FileRenameHistory.Length - 1).Remove(widthLK_Val01)
 
                 ElseIf RadioButtonWorkFolderName.Checked = True Then
-                    Directory.Move(widthLK_Val01, History.RenamedNames(History.RenamedNames.Length - 1)(widthLK_Val01))
-                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.RenamedNames(History.RenamedNames.Length - 1)(widthLK_Val01), """", Environment.NewLine)
-                    History.RenamedNames(History.RenamedNames.Length - 1).Remove(widthLK_Val01)
+                    Directory.Move(widthLK_Val01, History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(widthLK_Val01))
+                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(widthLK_Val01), """", Environment.NewLine)
+                    History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Remove(widthLK_Val01)
                 End If
 
                 ' Counts successes only; a thrown move skips this line.
@@ -91,10 +91,10 @@ Partial Public Class MainForm
                 If RadioButtonWorkFileName.Checked = True Then
                     ' Line breaks in the exception text become spaces so each ERR:MSG stays on one
                     ' log line.
-                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.OriginalNames(History.OriginalNames.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
+                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.FileRenameHistory(History.FileRenameHistory.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
 
                 ElseIf RadioButtonWorkFolderName.Checked = True Then
-                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.RenamedNames(History.RenamedNames.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
+                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
                 End If
             End Try
         Next
@@ -104,26 +104,26 @@ Partial Public Class MainForm
         ' the array shrinks by one, for example from 3 to 2. With two or fewer, the whole history
         ' is cleared and undo is disabled.
         If RadioButtonWorkFileName.Checked = True Then
-            If IsNothing(History.OriginalNames) = False Then
-                If History.OriginalNames(History.OriginalNames.Length - 1).Count < 1 Then
-                    If History.OriginalNames.Length > 2 Then
-                        ReDim Preserve History.OriginalNames(History.OriginalNames.Length - 2)
+            If IsNothing(History.FileRenameHistory) = False Then
+                If History.FileRenameHistory(History.FileRenameHistory.Length - 1).Count < 1 Then
+                    If History.FileRenameHistory.Length > 2 Then
+                        ReDim Preserve History.FileRenameHistory(History.FileRenameHistory.Length - 2)
                         ButtonRenUndo.Enabled = True
                     Else
-                        History.OriginalNames = Nothing
+                        History.FileRenameHistory = Nothing
                         ButtonRenUndo.Enabled = False
                     End If
                 End If
             End If
 
         ElseIf RadioButtonWorkFolderName.Checked = True Then
-            If IsNothing(History.RenamedNames) = False Then
-                If History.RenamedNames(History.RenamedNames.Length - 1).Count < 1 Then
-                    If History.RenamedNames.Length > 2 Then
-                        ReDim Preserve History.RenamedNames(History.RenamedNames.Length - 2)
+            If IsNothing(History.FolderRenameHistory) = False Then
+                If History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Count < 1 Then
+                    If History.FolderRenameHistory.Length > 2 Then
+                        ReDim Preserve History.FolderRenameHistory(History.FolderRenameHistory.Length - 2)
                         ButtonRenUndo.Enabled = True
                     Else
-                        History.RenamedNames = Nothing
+                        History.FolderRenameHistory = Nothing
                         ButtonRenUndo.Enabled = False
                     End If
                 End If

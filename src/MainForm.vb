@@ -87,48 +87,48 @@ Partial Public Class MainForm
             If RadioButtonWorkFileName.Checked Then
                 ' A history with one entry or none offers no undo. The count shows the entries
                 ' beyond the first, so a length of 4 shows 元に戻す(3).
-                If IsNothing(History.OriginalNames) OrElse History.OriginalNames.Length <= 1 Then
+                If IsNothing(History.FileRenameHistory) OrElse History.FileRenameHistory.Length <= 1 Then
                     ButtonRenUndo.Enabled = False
                     ButtonRenUndo.Text = "元に戻す"
                 Else
                     ButtonRenUndo.Enabled = True
-                    ButtonRenUndo.Text = "元に戻す(" & (History.OriginalNames.Length - 1) & ")"
+                    ButtonRenUndo.Text = "元に戻す(" & (History.FileRenameHistory.Length - 1) & ")"
                 End If
             ElseIf RadioButtonWorkFileMov.Checked Then
                 ' The label text is the only thing that tells file move apart from folder move on
                 ' the shared panel.
                 LabelMov.Text = "移動対象ファイル名の部分指定"
-                If IsNothing(History.MoveHistory) OrElse History.MoveHistory.Length <= 1 Then
+                If IsNothing(History.FileMoveHistory) OrElse History.FileMoveHistory.Length <= 1 Then
                     ButtonMovUndo.Enabled = False
                     ButtonMovUndo.Text = "元に戻す"
                 Else
                     ButtonMovUndo.Enabled = True
-                    ButtonMovUndo.Text = "元に戻す(" & (History.MoveHistory.Length - 1) & ")"
+                    ButtonMovUndo.Text = "元に戻す(" & (History.FileMoveHistory.Length - 1) & ")"
                 End If
             ElseIf RadioButtonWorkFolderName.Checked Then
-                If IsNothing(History.RenamedNames) OrElse History.RenamedNames.Length <= 1 Then
+                If IsNothing(History.FolderRenameHistory) OrElse History.FolderRenameHistory.Length <= 1 Then
                     ButtonRenUndo.Enabled = False
                     ButtonRenUndo.Text = "元に戻す"
                 Else
                     ButtonRenUndo.Enabled = True
-                    ButtonRenUndo.Text = "元に戻す(" & (History.RenamedNames.Length - 1) & ")"
+                    ButtonRenUndo.Text = "元に戻す(" & (History.FolderRenameHistory.Length - 1) & ")"
                 End If
             ElseIf RadioButtonWorkFolderMov.Checked Then
                 LabelMov.Text = "移動対象フォルダー名の部分指定"
-                If IsNothing(History.UndoHistory) OrElse History.UndoHistory.Length <= 1 Then
+                If IsNothing(History.FolderMoveHistory) OrElse History.FolderMoveHistory.Length <= 1 Then
                     ButtonMovUndo.Enabled = False
                     ButtonMovUndo.Text = "元に戻す"
                 Else
                     ButtonMovUndo.Enabled = True
-                    ButtonMovUndo.Text = "元に戻す(" & (History.UndoHistory.Length - 1) & ")"
+                    ButtonMovUndo.Text = "元に戻す(" & (History.FolderMoveHistory.Length - 1) & ")"
                 End If
             ElseIf RadioButtonDiffFileMov.Checked Then
-                If IsNothing(History.Mappings) OrElse History.Mappings.Length <= 1 Then
+                If IsNothing(History.DiffMoveHistory) OrElse History.DiffMoveHistory.Length <= 1 Then
                     ButtonDiffMovUndo.Enabled = False
                     ButtonDiffMovUndo.Text = "元に戻す"
                 Else
                     ButtonDiffMovUndo.Enabled = True
-                    ButtonDiffMovUndo.Text = "元に戻す(" & (History.Mappings.Length - 1) & ")"
+                    ButtonDiffMovUndo.Text = "元に戻す(" & (History.DiffMoveHistory.Length - 1) & ")"
                 End If
             End If
             ' Runs after every radio change, so the panels follow the selected mode.
@@ -197,16 +197,16 @@ Partial Public Class MainForm
         End If
     End Sub
     Private Sub OnRenInFolderTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxRenInFolder.TextChanged
-        ' CurrentFile follows every edit, even a partial path that does not exist yet.
-        History.CurrentFile = TextBoxRenInFolder.Text
+        ' RenameFolder follows every edit, even a partial path that does not exist yet.
+        History.RenameFolder = TextBoxRenInFolder.Text
     End Sub
     Private Sub ValidateRenBeforeText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxRenBef.TextChanged
-        ' Once IsMoveMode is set, this handler never shows the warning again.
-        If Not History.IsMoveMode Then
+        ' Once HeadMacroWarned is set, this handler never shows the warning again.
+        If Not History.HeadMacroWarned Then
             Dim beforeText As String
             beforeText = TextBoxRenBef.Text
             If beforeText.IndexOf("[^]") > 0 Then
-                History.IsMoveMode = True
+                History.HeadMacroWarned = True
                 Messages.ShowMessage(Resources.GetMessage(202), MessageBoxIcon.Exclamation)
             End If
         End If
