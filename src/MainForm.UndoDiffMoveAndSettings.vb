@@ -27,9 +27,9 @@ Partial Public Class MainForm
             ButtonDiffMov.Enabled = False
             ButtonDiffMovUndo.Enabled = False
 
-            Dim cur_ok As Integer = 0
-            Dim cur_ng As Integer = 0
-            Dim cur_err As String = String.Empty
+            Dim successCount As Integer = 0
+            Dim errorCount As Integer = 0
+            Dim lastTarget As String = String.Empty
 
             ' The default single empty entry is skipped in the loop, so any mode other than the
             ' diff move logs "UNDO:Unknown" and moves nothing.
@@ -37,8 +37,8 @@ Partial Public Class MainForm
 
             ' There is one log file per day, named yyyyMMdd.log. Every run on the same day is
             ' appended to it as a block that starts with a DTM line.
-            Dim logfil_nam As String = System.DateTime.Now.ToString("yyyyMMdd") & ".log"
-            Dim logfil_txt As String = "DTM:" & System.DateTime.Now.ToString("yyyy/MM/dd HH:mm") & Environment.NewLine
+            Dim logFileName As String = System.DateTime.Now.ToString("yyyyMMdd") & ".log"
+            Dim logText As String = "DTM:" & System.DateTime.Now.ToString("yyyy/MM/dd HH:mm") & Environment.NewLine
 
             ' Only the diff-move mode reads History.DiffMoveHistory. Its last element is the most recent
             ' move set, keyed by the file's current path.
@@ -46,9 +46,9 @@ Partial Public Class MainForm
                 '前回保存した内容からのundoの場合
                 targets = History.DiffMoveHistory(History.DiffMoveHistory.Length - 1).Keys.ToArray
 
-                logfil_txt &= "UNDO:FILE_DIFF_MOVE" & Environment.NewLine
+                logText &= "UNDO:FILE_DIFF_MOVE" & Environment.NewLine
             Else
-                logfil_txt &= "UNDO:Unknown" & Environment.NewLine
+                logText &= "UNDO:Unknown" & Environment.NewLine
 
             End If
 
@@ -68,17 +68,17 @@ Partial Public Class MainForm
                     ' because it reads that value. A failed move keeps its entry, so a later undo
                     ' can retry it.
                     System.IO.File.Move(src, History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)(src))
-                    logfil_txt &= """" & src & """" & Space(1) & """" & History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)(src) & """" & Environment.NewLine
+                    logText &= """" & src & """" & Space(1) & """" & History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)(src) & """" & Environment.NewLine
                     History.DiffMoveHistory(History.DiffMoveHistory.Length - 1).Remove(src)
 
-                    cur_ok += 1
+                    successCount += 1
 
                 Catch ex As Exception
-                    cur_ng += 1
-                    cur_err = src
+                    errorCount += 1
+                    lastTarget = src
                     ' The entry is still present here, because Remove is only reached after a
                     ' successful move.
-                    logfil_txt &= "ERR:IN:" & src & Environment.NewLine &
+                    logText &= "ERR:IN:" & src & Environment.NewLine &
                                     "ERR:OUT:" & History.DiffMoveHistory(History.DiffMoveHistory.Length - 1)(src) & Environment.NewLine &
                                     "ERR:MSG:" & Replace(ex.Message, Environment.NewLine, Space(1)) & Environment.NewLine
 
@@ -109,19 +109,19 @@ Partial Public Class MainForm
                     Directory.CreateDirectory(Resources.LogFolder)
                 End If
 
-                logfil_txt &= Environment.NewLine
+                logText &= Environment.NewLine
                 ' LogFolder is concatenated directly, so it must end with a path separator.
-                File.AppendAllText(Resources.LogFolder & logfil_nam, logfil_txt)
+                File.AppendAllText(Resources.LogFolder & logFileName, logText)
 
             Catch ex As Exception
             End Try
 
-            If cur_ng > 0 Then
+            If errorCount > 0 Then
                 ' Only the count and the last failing path are shown. Each individual error is in
                 ' the log.
-                Messages.ShowMessage("エラーが発生しました。" & vbCrLf & "エラー件数：" & cur_ng & "件" & vbCrLf & "エラー最後の対象：" & cur_err, MessageBoxIcon.Error)
+                Messages.ShowMessage("エラーが発生しました。" & vbCrLf & "エラー件数：" & errorCount & "件" & vbCrLf & "エラー最後の対象：" & lastTarget, MessageBoxIcon.Error)
             Else
-                Messages.ShowMessage("処理件数：" & cur_ok, MessageBoxIcon.Information)
+                Messages.ShowMessage("処理件数：" & successCount, MessageBoxIcon.Information)
             End If
 
             '選択できるようにする

@@ -37,33 +37,33 @@ Partial Public Class MainForm
         ButtonRen.Enabled = False
         ButtonRenUndo.Enabled = False
 
-        Dim iLngCtrCnt As Integer = 0
-        Dim iLngCtrErr As Integer = 0
-        Dim wrkErrTarget As String = String.Empty
+        Dim successCount As Integer = 0
+        Dim errorCount As Integer = 0
+        Dim lastTarget As String = String.Empty
 
         ' Starts with one empty entry so that, when neither rename mode is checked, the loop runs
         ' once, skips it and only "UNDO:Unknown" is logged.
-        Dim widthLK_Target() As String = {String.Empty}
+        Dim targets() As String = {String.Empty}
         ' Named yyyyMMdd plus ".log", so there is one file per day and every undo on that day
         ' appends to it.
-        Dim widthLK_LogFile As String = String.Concat(Date.Now.ToString("yyyyMMdd"), ".log")
-        Dim widthLK_LogData As String = String.Concat("DTM:", Date.Now.ToString("yyyy/MM/dd HH:mm"), Environment.NewLine)
+        Dim logFileName As String = String.Concat(Date.Now.ToString("yyyyMMdd"), ".log")
+        Dim logText As String = String.Concat("DTM:", Date.Now.ToString("yyyy/MM/dd HH:mm"), Environment.NewLine)
 
         If RadioButtonWorkFileName.Checked = True Then
             ' The keys are copied to an array first because the loop removes entries from the same
             ' collection.
-            widthLK_Target = History.FileRenameHistory(History.FileRenameHistory.Length - 1).Keys.ToArray
-            widthLK_LogData &= String.Concat("UNDO:FILE_RENAME", Environment.NewLine)
+            targets = History.FileRenameHistory(History.FileRenameHistory.Length - 1).Keys.ToArray
+            logText &= String.Concat("UNDO:FILE_RENAME", Environment.NewLine)
         ElseIf RadioButtonWorkFolderName.Checked = True Then
-            widthLK_Target = History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Keys.ToArray
-            widthLK_LogData &= String.Concat("UNDO:FOLDER_RENAME", Environment.NewLine)
+            targets = History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Keys.ToArray
+            logText &= String.Concat("UNDO:FOLDER_RENAME", Environment.NewLine)
         Else
-            widthLK_LogData &= String.Concat("UNDO:Unknown", Environment.NewLine)
+            logText &= String.Concat("UNDO:Unknown", Environment.NewLine)
         End If
 
-        For Each widthLK_Val01 As String In widthLK_Target
+        For Each target As String In targets
             Try
-                If String.IsNullOrEmpty(widthLK_Val01) = True Then
+                If String.IsNullOrEmpty(target) = True Then
                     Continue For
                 End If
                 ' Keeps the window responsive during long batches; this is why the controls above
@@ -72,29 +72,29 @@ Partial Public Class MainForm
                 If RadioButtonWorkFileName.Checked = True Then
                     ' The entry is removed only after the move succeeds, so a failed item remains
                     ' and keeps the step from being dropped below.
-                    File.Move(widthLK_Val01, History.FileRenameHistory(History.FileRenameHistory.Length - 1)(widthLK_Val01))
-                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.FileRenameHistory(History.FileRenameHistory.Length - 1)(widthLK_Val01), """", Environment.NewLine)
-                    History.FileRenameHistory(History.FileRenameHistory.Length - 1).Remove(widthLK_Val01)
+                    File.Move(target, History.FileRenameHistory(History.FileRenameHistory.Length - 1)(target))
+                    logText &= String.Concat("""", target, """", Space(1), """", History.FileRenameHistory(History.FileRenameHistory.Length - 1)(target), """", Environment.NewLine)
+                    History.FileRenameHistory(History.FileRenameHistory.Length - 1).Remove(target)
 
                 ElseIf RadioButtonWorkFolderName.Checked = True Then
-                    Directory.Move(widthLK_Val01, History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(widthLK_Val01))
-                    widthLK_LogData &= String.Concat("""", widthLK_Val01, """", Space(1), """", History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(widthLK_Val01), """", Environment.NewLine)
-                    History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Remove(widthLK_Val01)
+                    Directory.Move(target, History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(target))
+                    logText &= String.Concat("""", target, """", Space(1), """", History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(target), """", Environment.NewLine)
+                    History.FolderRenameHistory(History.FolderRenameHistory.Length - 1).Remove(target)
                 End If
 
                 ' Counts successes only; a thrown move skips this line.
-                iLngCtrCnt += 1
+                successCount += 1
             Catch ex As Exception
-                iLngCtrErr += 1
+                errorCount += 1
                 ' Only the last failing path is kept for the message; the log has every failure.
-                wrkErrTarget = widthLK_Val01
+                lastTarget = target
                 If RadioButtonWorkFileName.Checked = True Then
                     ' Line breaks in the exception text become spaces so each ERR:MSG stays on one
                     ' log line.
-                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.FileRenameHistory(History.FileRenameHistory.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
+                    logText &= String.Concat("ERR:IN:", target, Environment.NewLine, "ERR:OUT:", History.FileRenameHistory(History.FileRenameHistory.Length - 1)(target), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
 
                 ElseIf RadioButtonWorkFolderName.Checked = True Then
-                    widthLK_LogData &= String.Concat("ERR:IN:", widthLK_Val01, Environment.NewLine, "ERR:OUT:", History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(widthLK_Val01), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
+                    logText &= String.Concat("ERR:IN:", target, Environment.NewLine, "ERR:OUT:", History.FolderRenameHistory(History.FolderRenameHistory.Length - 1)(target), Environment.NewLine, "ERR:MSG:", Replace(ex.Message, Environment.NewLine, Space(1)), Environment.NewLine)
                 End If
             End Try
         Next
@@ -137,19 +137,19 @@ Partial Public Class MainForm
         Try
             If Directory.Exists(Resources.LogFolder) = False Then Directory.CreateDirectory(Resources.LogFolder)
             ' The blank line separates one run from the next in the daily file.
-            widthLK_LogData &= Environment.NewLine
+            logText &= Environment.NewLine
             ' The folder and file name are joined without a separator, so LogFolder must end with
             ' one.
-            File.AppendAllText(String.Concat(Resources.LogFolder, widthLK_LogFile), widthLK_LogData)
+            File.AppendAllText(String.Concat(Resources.LogFolder, logFileName), logText)
         Catch ex As Exception
         End Try
 
         ' Any error shows the error count and the last failed path instead of the processed count.
-        If iLngCtrErr > 0 Then
-            Call Messages.ShowMessage(String.Concat("エラーが発生しました。", Environment.NewLine, "エラー件数：", CStr(iLngCtrErr), "件", Environment.NewLine, "エラー最後の対象：", wrkErrTarget), MessageBoxIcon.Error)
+        If errorCount > 0 Then
+            Call Messages.ShowMessage(String.Concat("エラーが発生しました。", Environment.NewLine, "エラー件数：", CStr(errorCount), "件", Environment.NewLine, "エラー最後の対象：", lastTarget), MessageBoxIcon.Error)
 
         Else
-            Call Messages.ShowMessage(String.Concat("処理件数：", CStr(iLngCtrCnt)), MessageBoxIcon.Information)
+            Call Messages.ShowMessage(String.Concat("処理件数：", CStr(successCount)), MessageBoxIcon.Information)
         End If
 
         ' ButtonRen and ButtonRenUndo are not re-enabled here; undo availability was already set
@@ -191,14 +191,14 @@ Partial Public Class MainForm
             ' "FileNameW" is the shell's Unicode file-name list. Only the first dropped item is
             ' used, and a dropped file yields its containing folder.
             If e.Data.GetDataPresent("FileNameW") = True Then
-                Dim widthLK_FileList() As String = CType(e.Data.GetData("FileNameW"), String())
-                If widthLK_FileList.Length > 0 Then
-                    If File.Exists(widthLK_FileList(0)) Then
-                        TextBoxMovInFolder.Text = Path.GetDirectoryName(widthLK_FileList(0))
+                Dim droppedPaths() As String = CType(e.Data.GetData("FileNameW"), String())
+                If droppedPaths.Length > 0 Then
+                    If File.Exists(droppedPaths(0)) Then
+                        TextBoxMovInFolder.Text = Path.GetDirectoryName(droppedPaths(0))
                     Else
                         ' Anything that is not an existing file is taken as given, whether it is a
                         ' folder or a path that no longer exists.
-                        TextBoxMovInFolder.Text = widthLK_FileList(0)
+                        TextBoxMovInFolder.Text = droppedPaths(0)
                     End If
                 End If
             End If
@@ -207,11 +207,11 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub BrowseMovInFolder(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonMovInFolder.Click
-        Dim widthLK_FolderSelect As New FolderBrowserDialog
-        widthLK_FolderSelect.Description = "フォルダーを選択してください。"
-        widthLK_FolderSelect.ShowNewFolderButton = True
-        If widthLK_FolderSelect.ShowDialog(Me) = DialogResult.OK Then
-            TextBoxMovInFolder.Text = widthLK_FolderSelect.SelectedPath
+        Dim dialog As New FolderBrowserDialog
+        dialog.Description = "フォルダーを選択してください。"
+        dialog.ShowNewFolderButton = True
+        If dialog.ShowDialog(Me) = DialogResult.OK Then
+            TextBoxMovInFolder.Text = dialog.SelectedPath
         End If
     End Sub
 
@@ -255,12 +255,12 @@ Partial Public Class MainForm
     Private Sub SetMovOutFromDrop(sender As System.Object, e As System.Windows.Forms.DragEventArgs) Handles ButtonMovOutDragDrop.DragDrop
         Try
             If e.Data.GetDataPresent("FileNameW") = True Then
-                Dim widthLK_FileList() As String = CType(e.Data.GetData("FileNameW"), String())
-                If widthLK_FileList.Length > 0 Then
-                    If File.Exists(widthLK_FileList(0)) Then
-                        TextBoxMovOutFolder.Text = Path.GetDirectoryName(widthLK_FileList(0))
+                Dim droppedPaths() As String = CType(e.Data.GetData("FileNameW"), String())
+                If droppedPaths.Length > 0 Then
+                    If File.Exists(droppedPaths(0)) Then
+                        TextBoxMovOutFolder.Text = Path.GetDirectoryName(droppedPaths(0))
                     Else
-                        TextBoxMovOutFolder.Text = widthLK_FileList(0)
+                        TextBoxMovOutFolder.Text = droppedPaths(0)
                     End If
                 End If
             End If
@@ -269,12 +269,12 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub BrowseMovOutFolder(sender As System.Object, e As System.EventArgs) Handles ButtonMovOutFolder.Click
-        Dim widthLK_FolderSelect As New FolderBrowserDialog
+        Dim dialog As New FolderBrowserDialog
         Try
-            widthLK_FolderSelect.Description = "フォルダーを選択してください。"
-            widthLK_FolderSelect.ShowNewFolderButton = True
-            If widthLK_FolderSelect.ShowDialog(Me) = DialogResult.OK Then
-                TextBoxMovOutFolder.Text = widthLK_FolderSelect.SelectedPath
+            dialog.Description = "フォルダーを選択してください。"
+            dialog.ShowNewFolderButton = True
+            If dialog.ShowDialog(Me) = DialogResult.OK Then
+                TextBoxMovOutFolder.Text = dialog.SelectedPath
             End If
 
         Catch ex As Exception
