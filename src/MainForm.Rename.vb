@@ -163,7 +163,7 @@ Partial Public Class MainForm
                 Application.DoEvents()
                 Try
                     fileName = System.IO.Path.GetFileName(entry.Path)
-ReNuByWF:
+ComputeNewPath:
                     newPath = String.Empty
                     ' With no padding width selected, 3 is used. A selected width must be above
                     ' zero for a new name to be computed.
@@ -209,7 +209,7 @@ ReNuByWF:
                     If Not String.IsNullOrEmpty(newPath) Then
                         ' A rename happens only when a non-empty path that differs from the
                         ' current one was computed.
-                        If Not entry.Path = newPath Then GoTo ReNmByFL
+                        If Not entry.Path = newPath Then GoTo RenameEntry
                     End If
                     ' When the replacement contains "[NUM]" and the name still matches the search
                     ' text, the number is bumped and the new name recomputed, so a number that
@@ -222,11 +222,11 @@ ReNuByWF:
                             searchText = TextBoxRenBef.Text.Substring(3)
                             If String.IsNullOrEmpty(searchText) = True Then
                                 number = number + 1
-                                GoTo ReNuByWF
+                                GoTo ComputeNewPath
                             End If
                             If fileName.IndexOf(searchText) = 0 Then
                                 number = number + 1
-                                GoTo ReNuByWF
+                                GoTo ComputeNewPath
                             End If
                             ' errorMessage is cleared after logging so it is not attached to the
                             ' next entry.
@@ -235,20 +235,20 @@ ReNuByWF:
                                 logText = logText & "ERR:MSG:" & errorMessage & Environment.NewLine
                                 errorMessage = String.Empty
                             End If
-                            GoTo LbContinue
+                            GoTo NextEntry
                         ElseIf TextBoxRenBef.Text.Length >= 3 Then
                             If TextBoxRenBef.Text.LastIndexOf("[$]") = (TextBoxRenBef.Text.Length - 3) Then
                                 searchText = TextBoxRenBef.Text.Substring(0, TextBoxRenBef.Text.Length - 3)
                                 If String.IsNullOrEmpty(searchText) = True Then
                                     number = number + 1
-                                    GoTo ReNuByWF
+                                    GoTo ComputeNewPath
                                 End If
                                 ' LastIndexOf must be checked for -1 first. With "abc" and "x_abc"
                                 ' it returns 2, which equals 5 - 3, so the name ends in the search
                                 ' text.
                                 If fileName.LastIndexOf(searchText) >= 0 AndAlso fileName.LastIndexOf(searchText) = (fileName.Length - searchText.Length) Then
                                     number = number + 1
-                                    GoTo ReNuByWF
+                                    GoTo ComputeNewPath
                                 End If
                                 If Not String.IsNullOrEmpty(errorMessage) Then
                                     logText = logText & "ERR:IN:" & entry.Path & Environment.NewLine
@@ -257,12 +257,12 @@ ReNuByWF:
                                 End If
                                 ' An anchored pattern that does not match skips the entry without
                                 ' falling through to the containment test.
-                                GoTo LbContinue
+                                GoTo NextEntry
                             End If
                         End If
                         If fileName.IndexOf(TextBoxRenBef.Text) > -1 Then
                             number = number + 1
-                            GoTo ReNuByWF
+                            GoTo ComputeNewPath
                         End If
                     End If
                     If Not String.IsNullOrEmpty(errorMessage) Then
@@ -270,10 +270,10 @@ ReNuByWF:
                         logText = logText & "ERR:MSG:" & errorMessage & Environment.NewLine
                         errorMessage = String.Empty
                     End If
-                    GoTo LbContinue
+                    GoTo NextEntry
 ' The undo entry is added only after the move succeeds. It is keyed by the new path with the old
 ' path as its value, so undo can move each item back.
-ReNmByFL:           If RadioButtonWorkFileName.Checked = True Then
+RenameEntry:        If RadioButtonWorkFileName.Checked = True Then
                         System.IO.File.Move(entry.Path, newPath)
                         History.FileRenameHistory(History.FileRenameHistory.Length - 1).Add(newPath, entry.Path)
                     ElseIf RadioButtonWorkFolderName.Checked = True Then
@@ -290,7 +290,7 @@ ReNmByFL:           If RadioButtonWorkFileName.Checked = True Then
                     number = number + 1
                     renamedCount = renamedCount + 1
 
-LbContinue:
+NextEntry:
                 Catch ex As Exception
                     Messages.ShowMessage("エラーが発生したので処理を中止しました。" & Environment.NewLine &
             "ファイル名：" & fileName,
