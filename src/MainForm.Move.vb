@@ -265,7 +265,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub RunUndo(sender As Object, e As EventArgs) Handles ButtonMovUndo.Click
+    Private Sub UndoMove(sender As Object, e As EventArgs) Handles ButtonMovUndo.Click
 
         If Not Me.IsRunning Then
             Me.IsRunning = True
@@ -423,7 +423,7 @@ Partial Public Class MainForm
     ''' Any exception from UpdatePanelVisibility when this option changes is ignored, so toggling
     ''' the option never raises an error.
     ''' </summary>
-    Private Sub RunUndoSafely(sender As Object, e As EventArgs) Handles RadioButtonDiffFileMov.CheckedChanged
+    Private Sub HandleDiffFileMovCheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonDiffFileMov.CheckedChanged
         Try
             Me.UpdatePanelVisibility()
         Catch ex As Exception

@@ -12,9 +12,8 @@ Partial Public Class MainForm
         ' buttons keep whatever Text and Enabled state they had reached.
         Try
 
-            Dim args0 As Integer = undoKind
             ' Values other than 0, 1 and 2 match no case and change nothing.
-            Select Case args0
+            Select Case undoKind
                 ' If neither name radio button is checked, ButtonRenUndo is left as it was.
                 Case 0
                     'rename

@@ -160,7 +160,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "イベント「ButtonLogFolder_Click」"
-    Private Sub OpenDataFolder(sender As Object, e As EventArgs) Handles ButtonLogFolder.Click
+    Private Sub OpenLogFolder(sender As Object, e As EventArgs) Handles ButtonLogFolder.Click
         Try
             If Not Directory.Exists(Resources.LogFolder) Then
                 Directory.CreateDirectory(Resources.LogFolder)
@@ -303,7 +303,6 @@ Partial Public Class MainForm
     ''' combos throws.
     ''' </summary>
     Private Function ApplySettings(ByRef settings As FileRenameService.RenameSettings, saveToFile As Boolean) As Boolean
-        Dim dic As New Dictionary(Of String, String)
         Dim ret As Boolean = False
 
         Try

@@ -8,7 +8,7 @@ Partial Public Class MainForm
     ''' Undoes the newest recorded step for the selected mode. Keys are current paths and values are
     ''' the paths to move back to. Items that fail stay in the step so a later undo can retry them.
     ''' </summary>
-    Private Sub ExecuteRename(sender As System.Object, e As System.EventArgs) Handles ButtonRenUndo.Click
+    Private Sub UndoRename(sender As System.Object, e As System.EventArgs) Handles ButtonRenUndo.Click
         ' Application.DoEvents in the loop lets further clicks be processed, so this flag makes a
         ' second click return at once instead of starting a nested undo.
         If IsRunning = True Then
