@@ -26,7 +26,7 @@ Partial Public Class MainForm
             ' A dropped file sets its parent folder, and anything else is taken as a folder
             ' path.
             If e.Data.GetDataPresent("FileNameW") Then
-                Dim droppedPaths As [String]() = DirectCast(e.Data.GetData("FileNameW"), [String]())
+                Dim droppedPaths As String() = DirectCast(e.Data.GetData("FileNameW"), String())
                 'ファイルのDrag & Dropの場合
                 If droppedPaths.Length > 0 Then
                     'ファイルを選択する
@@ -60,7 +60,7 @@ Partial Public Class MainForm
         Try
 
             If e.Data.GetDataPresent("FileNameW") Then
-                Dim droppedPaths As [String]() = DirectCast(e.Data.GetData("FileNameW"), [String]())
+                Dim droppedPaths As String() = DirectCast(e.Data.GetData("FileNameW"), String())
                 'ファイルのDrag & Dropの場合
                 If droppedPaths.Length > 0 Then
                     'ファイルを選択する
@@ -94,7 +94,7 @@ Partial Public Class MainForm
         Try
 
             If e.Data.GetDataPresent("FileNameW") Then
-                Dim droppedPaths As [String]() = DirectCast(e.Data.GetData("FileNameW"), [String]())
+                Dim droppedPaths As String() = DirectCast(e.Data.GetData("FileNameW"), String())
                 'ファイルのDrag & Dropの場合
                 If droppedPaths.Length > 0 Then
                     'ファイルを選択する
@@ -114,43 +114,43 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub BrowseInFolder(sender As Object, e As System.EventArgs) Handles ButtonDiffMovInFolder.Click
-        Dim sfd1 As New System.Windows.Forms.FolderBrowserDialog()
+        Dim dialog As New System.Windows.Forms.FolderBrowserDialog()
 
-        sfd1.Description = "フォルダーを選択してください。"
+        dialog.Description = "フォルダーを選択してください。"
         ' 「新しいフォルダーの作成する」ボタンを表示する（New buttonの表示/非表示）
-        sfd1.ShowNewFolderButton = True
+        dialog.ShowNewFolderButton = True
 
-        If sfd1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-            TextBoxDiffMovInFolder.Text = sfd1.SelectedPath
+            TextBoxDiffMovInFolder.Text = dialog.SelectedPath
         End If
 
     End Sub
 
     Private Sub BrowseTargetFolder(sender As Object, e As System.EventArgs) Handles ButtonDiffMovTarFolder.Click
-        Dim sfd1 As New System.Windows.Forms.FolderBrowserDialog()
+        Dim dialog As New System.Windows.Forms.FolderBrowserDialog()
 
-        sfd1.Description = "フォルダーを選択してください。"
+        dialog.Description = "フォルダーを選択してください。"
         ' 「新しいフォルダーの作成する」ボタンを表示する（New buttonの表示/非表示）
-        sfd1.ShowNewFolderButton = True
+        dialog.ShowNewFolderButton = True
 
-        If sfd1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-            TextBoxDiffMovTarFolder.Text = sfd1.SelectedPath
+            TextBoxDiffMovTarFolder.Text = dialog.SelectedPath
         End If
 
     End Sub
 
     Private Sub BrowseMoveFolder(sender As Object, e As System.EventArgs) Handles ButtonDiffMovMovFolder.Click
-        Dim sfd1 As New System.Windows.Forms.FolderBrowserDialog()
+        Dim dialog As New System.Windows.Forms.FolderBrowserDialog()
 
-        sfd1.Description = "フォルダーを選択してください。"
+        dialog.Description = "フォルダーを選択してください。"
         ' 「新しいフォルダーの作成する」ボタンを表示する（New buttonの表示/非表示）
-        sfd1.ShowNewFolderButton = True
+        dialog.ShowNewFolderButton = True
 
-        If sfd1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-            TextBoxDiffMovMovFolder.Text = sfd1.SelectedPath
+            TextBoxDiffMovMovFolder.Text = dialog.SelectedPath
         End If
 
     End Sub
@@ -349,7 +349,7 @@ Partial Public Class MainForm
                 Dim destPath As String
 
                 '検索ファイル名に重複があったら後者を採用するので問題ないHashset
-                Dim refNames As New HashSet(Of String)(refFiles.[Select](Function(f) Path.GetFileName(f)), StringComparer.OrdinalIgnoreCase)
+                Dim refNames As New HashSet(Of String)(refFiles.Select(Function(f) Path.GetFileName(f)), StringComparer.OrdinalIgnoreCase)
 
                 For Each targetFile As String In Directory.GetFiles(History.DiffTargetFolder)
                     ' DoEvents lets UI messages, including clicks, run during the loop.
